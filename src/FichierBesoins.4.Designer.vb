@@ -1,0 +1,57 @@
+Partial Class FichierBesoins
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH08 As System.Windows.Forms.TextBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH07 As System.Windows.Forms.TextBox
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH06 As System.Windows.Forms.TextBox
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH05 As System.Windows.Forms.TextBox
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH04 As System.Windows.Forms.TextBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH03 As System.Windows.Forms.TextBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH02 As System.Windows.Forms.TextBox
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_BCH01 As System.Windows.Forms.TextBox
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents GroupBoxChauffage_TypeEmetteur As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButtonChauffage_TypeEmetteur1 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonChauffage_TypeEmetteur0 As System.Windows.Forms.RadioButton
+    Friend WithEvents TextBoxChauffage_SurfaceChauffee As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxChauffage_DTemetteur As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxChauffage_DTNom As System.Windows.Forms.TextBox
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxChauffage_TextBase As System.Windows.Forms.TextBox
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents Button_SaveFileBesoinsChauffage As System.Windows.Forms.Button
+    Friend WithEvents SaveFileDialog_BesoinsChauffage As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents TabBesoinsPiscine As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_TPiscine12 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine11 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine10 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine9 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine6 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine3 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TPiscine1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_TInt12 As System.Windows.Forms.TextBox
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_TInt11 As System.Windows.Forms.TextBox
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_TInt10 As System.Windows.Forms.TextBox
+    Friend WithEvents Label63 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_TInt9 As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,55 @@
+Partial Class FichierBesoins
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TextBox_Renouv12 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv11 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv10 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv9 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv6 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv3 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Renouv1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv12 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv11 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv10 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv9 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv6 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv3 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Couv1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label76 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_Decouv12 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv11 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv10 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv9 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv6 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv3 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_Decouv1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label99 As System.Windows.Forms.Label
+    Friend WithEvents Label100 As System.Windows.Forms.Label
+    Friend WithEvents Label97 As System.Windows.Forms.Label
+    Friend WithEvents Label98 As System.Windows.Forms.Label
+    Friend WithEvents Label95 As System.Windows.Forms.Label
+    Friend WithEvents Label96 As System.Windows.Forms.Label
+    Friend WithEvents Label93 As System.Windows.Forms.Label
+    Friend WithEvents Label94 As System.Windows.Forms.Label
+    Friend WithEvents Label91 As System.Windows.Forms.Label
+    Friend WithEvents Label92 As System.Windows.Forms.Label
+    Friend WithEvents Label89 As System.Windows.Forms.Label
+    Friend WithEvents Label90 As System.Windows.Forms.Label
+    Friend WithEvents Label87 As System.Windows.Forms.Label
+    Friend WithEvents Label88 As System.Windows.Forms.Label
+End Class

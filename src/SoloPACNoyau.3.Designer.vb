@@ -1,0 +1,56 @@
+Partial Class SoloPACNoyau
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents RadioButtonStock_Situation0_BallonPrechauffage As System.Windows.Forms.RadioButton
+    Friend WithEvents TextBoxStock_Tenv_BallonPrechauffage As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxStock_VolUni_BallonPrechauffage As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxNbBallon_BallonPrechauffage As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxExpositionCapteur2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxExpositionCapteur1 As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBoxEauTechnique_BallonPrechauffage As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBoxETPrec_Circuit_Long As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents GroupBoxEauTechnique_BallonPrioritaire As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBoxETPrio_Circuit_Long As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButtonStock_NatureIsol1_BallonPrioritaire As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonStock_NatureIsol0_BallonPrioritaire As System.Windows.Forms.RadioButton
+    Friend WithEvents TextBoxStock_EpIsol_BallonPrioritaire As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButtonStock_Situation1_BallonPrioritaire As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonStock_Situation0_BallonPrioritaire As System.Windows.Forms.RadioButton
+    Friend WithEvents TextBoxStock_Tenv_BallonPrioritaire As System.Windows.Forms.TextBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxStock_VolUni_BallonPrioritaire As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxNbBallon_BallonPrioritaire As System.Windows.Forms.TextBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents GroupBoxBesoinsECS As System.Windows.Forms.GroupBox
+    Friend WithEvents DataGridBesoinsECS As System.Windows.Forms.DataGridView
+    Friend WithEvents ButtonChangeBesoinsECS As System.Windows.Forms.Button
+    Friend WithEvents TabPageSynthese As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBoxInstallation As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBoxFichierInstallation As System.Windows.Forms.TextBox
+    Friend WithEvents LabelNomFichierCapteur2 As System.Windows.Forms.Label
+    Friend WithEvents LabelNomFichierCapteur1 As System.Windows.Forms.Label
+    Friend WithEvents LabelFichierBesoinsECS As System.Windows.Forms.Label
+    Friend WithEvents GroupBoxDefinitionBouclage As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBoxBouclage_Long As System.Windows.Forms.TextBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxBouclage_DT As System.Windows.Forms.TextBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxBouclage_Debit As System.Windows.Forms.TextBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents RadioButtonDef_Bouclage4 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonDef_Bouclage3 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonDef_Bouclage2 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonDef_Bouclage1 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonDef_Bouclage0 As System.Windows.Forms.RadioButton
+End Class
