@@ -2,8 +2,8 @@
 # Construit le programme et ses tests, puis lance les tests sous Mono ; xvfb-run fournit l'affichage.
 set -eo pipefail
 cd "$(dirname "$0")/.."
-dotnet build src/SoloPAC.vbproj -nologo -v q
-dotnet build tests/SoloPAC.Tests.vbproj -nologo -v q
+dotnet build src/SoloPAC.vbproj -nologo -v q -clp:ErrorsOnly
+dotnet build tests/SoloPAC.Tests.vbproj -nologo -v q -clp:ErrorsOnly
 paquets=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: *//')
 cd tests/bin/Debug/net48
 set +e
