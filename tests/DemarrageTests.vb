@@ -4,9 +4,10 @@ Public Class DemarrageTests
 
     <Fact>
     Sub Demarrage_LitLesListesEtPrepareLesGrilles()
-        Dim Fenetre = DemarrerFenetre()
+        ' Le dialogue d'ouverture de projet est présenté puis annulé
+        Assert.Equal(1, DemarrerFenetre())
+        Dim Fenetre = My.Forms.SoloPACNoyau
         Try
-            Assert.True(DialogueAnnule)
             Assert.Equal("OK", Champ(Fenetre, "MessageLectureInstallation"))
             Assert.NotEmpty(CType(Champ(Fenetre, "Communes"), List(Of Commune)))
             Assert.NotEmpty(CType(Champ(Fenetre, "StationsClimatiques"), List(Of StationClimatique)))
