@@ -14,17 +14,25 @@ Module Outils
     End Function
 
     ''' <summary>
-    ''' Exécute Action ; chaque fenêtre modale (dialogue de fichier, message) qu'elle ouvre est
-    ''' annulée comme par un clic. Rend le nombre de fenêtres ainsi fermées.
+    ''' Exécute Action ; la première fenêtre modale qu'elle ouvre reçoit Reponse (un dialogue de
+    ''' fichier garde alors le nom qu'il portait), les suivantes (messages) sont annulées. Rend le
+    ''' nombre de fenêtres annulées.
     ''' </summary>
-    Function FenetresModalesFermees(Action As Action) As Integer
+    Function FenetresModalesFermees(Action As Action, Optional Reponse As DialogResult = DialogResult.Cancel) As Integer
         Dim Nombre As Integer = 0
+        Dim Vues As New HashSet(Of Form)
         Using Minuterie As New Timer With {.Interval = 300}
             AddHandler Minuterie.Tick, Sub()
+                                           ' Mono garde la fenêtre d'un dialogue de fichier d'un appel à l'autre
                                            For Each Fenetre As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                               If Fenetre.Modal AndAlso Fenetre.DialogResult = DialogResult.None Then
-                                                   Fenetre.DialogResult = DialogResult.Cancel
-                                                   Nombre += 1
+                                               If Fenetre.Modal AndAlso Fenetre.Visible AndAlso Vues.Add(Fenetre) Then
+                                                   If Vues.Count = 1 AndAlso Reponse = DialogResult.OK Then
+                                                       ' Validation par le bouton du dialogue, qui reprend le nom de fichier affiché
+                                                       BoutonValider(Fenetre).PerformClick()
+                                                   Else
+                                                       Fenetre.Close()
+                                                       Nombre += 1
+                                                   End If
                                                End If
                                            Next
                                        End Sub
@@ -32,6 +40,16 @@ Module Outils
             Action()
         End Using
         Return Nombre
+    End Function
+
+    ' Bouton Ouvrir ou Enregistrer d'un dialogue de fichier de Mono
+    Private Function BoutonValider(Parent As Control) As Button
+        For Each Controle As Control In Parent.Controls
+            If TypeOf Controle Is Button AndAlso {"Open", "Save", "OK"}.Contains(Controle.Text.Replace("&", "")) Then Return CType(Controle, Button)
+            Dim Trouve As Button = BoutonValider(Controle)
+            If Trouve IsNot Nothing Then Return Trouve
+        Next
+        Return Nothing
     End Function
 
     ''' <summary>
@@ -44,14 +62,13 @@ Module Outils
     End Function
 
     ''' <summary>
-    ''' Ouvre un projet livré comme le menu Ouvrir ; rend le nombre de messages affichés.
+    ''' Ouvre un projet livré par le menu Fichier > Ouvrir, le dialogue validé sur ce fichier ; rend
+    ''' le nombre de messages affichés.
     ''' </summary>
     Function OuvrirProjet(Nom As String) As Integer
-        Dim Fichier As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Installations", Nom)
-        Return FenetresModalesFermees(Sub()
-                                          Appeler(My.Forms.SoloPACNoyau, "Charge_Projet", Fichier)
-                                          Appeler(My.Forms.SoloPACNoyau, "Affiche_Projet")
-                                      End Sub)
+        Dim Fenetre = My.Forms.SoloPACNoyau
+        Fenetre.OpenFileDialog_FichierInstallation.FileName = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Installations", Nom)
+        Return FenetresModalesFermees(Sub() Fenetre.OuvrirMenuItem.PerformClick(), DialogResult.OK)
     End Function
 
     Sub FermerFenetre()
