@@ -148,8 +148,10 @@ Partial Public Class SoloPACNoyau
             ' Replace is case-sensitive, so a name ending in .XML keeps its extension and the
             ' result path then equals the report path.
             FileNameResultatHTML = Replace(FileNameRapportHTML, ".html", "Resultat.html")
+            DemarrageProjet = True
             Charge_Projet(FileNameInstallation)
             Affiche_Projet()
+            DemarrageProjet = False
             ButtonModification.BackColor = Color.Red
         End If
     End Sub

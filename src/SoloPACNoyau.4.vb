@@ -387,16 +387,14 @@ Partial Public Class SoloPACNoyau
         ' Tenv is written only for situation 0. Otherwise the box is disabled and keeps whatever
         ' text it had before.
         If Projet.Installation.StockPrechauffage_Situation = 0 Then
-            RadioButtonStock_NatureIsol0_BallonPrechauffage.Checked = True
+            RadioButtonStock_Situation0_BallonPrechauffage.Checked = True
             TextBoxStock_Tenv_BallonPrechauffage.Enabled = True
             TextBoxStock_Tenv_BallonPrechauffage.Text = Projet.Installation.StockPrechauffage_Tenv
         Else
-            RadioButtonStock_NatureIsol1_BallonPrechauffage.Checked = True
+            RadioButtonStock_Situation1_BallonPrechauffage.Checked = True
             TextBoxStock_Tenv_BallonPrechauffage.Enabled = False
         End If
         TextBoxStock_EpIsol_BallonPrechauffage.Text = Projet.Installation.StockPrechauffage_EpIsol
-        ' This block runs after the situation block and sets the same two radio buttons, so the
-        ' insulation nature decides which one is left checked.
         If Projet.Installation.StockPrechauffage_NatureIsol = 0 Then
             RadioButtonStock_NatureIsol0_BallonPrechauffage.Checked = True
         Else
@@ -404,6 +402,7 @@ Partial Public Class SoloPACNoyau
         End If
 
         TextBoxStockPrechauffage_Paux.Text = Projet.Installation.StockPrechauffage_Paux
+        TextBoxStockPrechauffage_Tcons.Text = Projet.Installation.StockPrechauffage_Tcons
 
         'Variables circuit preparation EFC instantanee
         ComboBox_ETPrec_ClasseIsolation.SelectedIndex = Projet.Installation.ETPrec_ClasseIsolation - 1
@@ -414,16 +413,14 @@ Partial Public Class SoloPACNoyau
         TextBoxStock_VolUni_BallonPrioritaire.Text = Projet.Installation.StockPrioritaire_VolUni
         ' As for the preheating tank, Tenv is written only when the situation is 0.
         If Projet.Installation.StockPrioritaire_Situation = 0 Then
-            RadioButtonStock_NatureIsol0_BallonPrioritaire.Checked = True
+            RadioButtonStock_Situation0_BallonPrioritaire.Checked = True
             TextBoxStock_Tenv_BallonPrioritaire.Enabled = True
             TextBoxStock_Tenv_BallonPrioritaire.Text = Projet.Installation.StockPrioritaire_Tenv
         Else
-            RadioButtonStock_NatureIsol1_BallonPrioritaire.Checked = True
+            RadioButtonStock_Situation1_BallonPrioritaire.Checked = True
             TextBoxStock_Tenv_BallonPrioritaire.Enabled = False
         End If
         TextBoxStock_EpIsol_BallonPrioritaire.Text = Projet.Installation.StockPrioritaire_EpIsol
-        ' Same order as for the preheating tank: the insulation nature decides which radio button
-        ' is left checked.
         If Projet.Installation.StockPrioritaire_NatureIsol = 0 Then
             RadioButtonStock_NatureIsol0_BallonPrioritaire.Checked = True
         Else

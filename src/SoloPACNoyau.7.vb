@@ -285,11 +285,14 @@ Partial Public Class SoloPACNoyau
             FileNameBesoinsChauffage = System.IO.Directory.GetCurrentDirectory & "\BesoinsChauffage\" & Projet.FichierBesoinsChauffage
             Call LectureFichierBesoinsChauffage(FileNameBesoinsChauffage)
             ' These boxes are refreshed from FichierBesoinsChauffage even when the read above
-            ' failed, so they may show earlier values.
+            ' failed, so they may show earlier values. Their handler is held off meanwhile, so the
+            ' boxes not yet refreshed do not write their old values back into the file just read.
+            DemarrageProjet = True
             TextBoxChauffage_TextBase.Text = Me.FichierBesoinsChauffage.TextBase
             TextBoxChauffage_DTNom.Text = Me.FichierBesoinsChauffage.DTNom
             TextBoxChauffage_DTemetteur.Text = Me.FichierBesoinsChauffage.DTEmetteur
             TextBoxChauffage_SurfaceChauffee.Text = Me.FichierBesoinsChauffage.Chauffage_SurfaceChauffee
+            DemarrageProjet = False
         End If
 
     End Sub
