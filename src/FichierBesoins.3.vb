@@ -21,7 +21,7 @@ Partial Public Class FichierBesoins
     ''' recomputed, so the fields and the displayed results always match the current text.
     ''' </summary>
     Private Sub Modification_Texte_Entier(sender As Object, e As EventArgs) Handles TextBox_T1.TextChanged, TextBox_T2.TextChanged, TextBox_T3.TextChanged, TextBox_T4.TextChanged, TextBox_T5.TextChanged, TextBox_T6.TextChanged,
-                                                                                   TextBox_NbChEco.TextChanged, TextBox_NbCh12.TextChanged, TextBox_NbCh34.TextChanged, TextBox_NbCouvertsRestauration.TextChanged, TextBox_NbPersonneCamping.TextChanged, TextBox_NbLitsRetraite.TextChanged, TextBox_NbLitsHopital.TextChanged
+                                                                                   TextBox_NbChEco.TextChanged, TextBox_NbCh12.TextChanged, TextBox_NbCh34.TextChanged, TextBox_NbCh5.TextChanged, TextBox_NbCouvertsRestauration.TextChanged, TextBox_NbPersonneCamping.TextChanged, TextBox_NbLitsRetraite.TextChanged, TextBox_NbLitsHopital.TextChanged
 
         'Sécuriser la saisie : vérifier que l'utilisateur entre des entiers
         Try

@@ -21,9 +21,9 @@ Partial Public Class SoloPACNoyau
         ' Either "." or ",", taken from the user's culture at start-up.
         SeparateurDecimal = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
         DataGridAffichage.Rows.Add(13)
-        DataGridBesoinsECS.Rows.Add(11)
-        DataGridBesoinsPiscine.Rows.Add(11)
-        DataGridBesoinsChauffage.Rows.Add(11)
+        DataGridBesoinsECS.Rows.Add(12)
+        DataGridBesoinsPiscine.Rows.Add(12)
+        DataGridBesoinsChauffage.Rows.Add(12)
         ' Affectation des répertoires pour les différents fichiers d'entrées
         OpenFileDialog_FichierInstallation.InitialDirectory = Directory.GetCurrentDirectory + "\Installations"
         OpenFileDialogClimat.InitialDirectory = Directory.GetCurrentDirectory + "\Climats"

@@ -292,6 +292,7 @@ Partial Public Class SoloPACNoyau
             TextBoxChauffage_DTNom.Text = Me.FichierBesoinsChauffage.DTNom
             TextBoxChauffage_DTemetteur.Text = Me.FichierBesoinsChauffage.DTEmetteur
             TextBoxChauffage_SurfaceChauffee.Text = Me.FichierBesoinsChauffage.Chauffage_SurfaceChauffee
+            If FichierBesoinsChauffage.Type_Emetteur = 0 Then RadioButtonChauffage_TypeEmetteur0.Checked = True Else RadioButtonChauffage_TypeEmetteur1.Checked = True
             DemarrageProjet = False
         End If
 
@@ -425,11 +426,10 @@ Partial Public Class SoloPACNoyau
             ' example, two points on the same meridian 1° apart give Acos(cos 1°) × 6371 ≈ 111 km.
             Distance = Acos(l_Lat1 * l_Lat2 + l_lomega1 * l_lomega2 * l_cosomega) * 6371
             ' Only a station closer than the current fifth entry is considered. The J loop inserts
-            ' it into rows 0 to 3, shifting later rows down by one; row 4 only ever receives an
-            ' entry pushed down from row 3.
+            ' it at its rank among rows 0 to 4, shifting later rows down by one.
             If Distance < StationProche(4, 1) Then
                 Distance_min = Distance                                'distance mininale
-                For J = 0 To 3                                                                       'test position de la station dans le tableau (4 premiers rangs)
+                For J = 0 To 4                                                                       'test position de la station dans le tableau (5 rangs)
                     If Distance < StationProche(J, 1) Then
                         For Ki = 4 To J + 1 Step -1
                             StationProche(Ki, 0) = StationProche(Ki - 1, 0)

@@ -2316,8 +2316,7 @@ Partial Class SoloPACNoyau
         '
         'DataGridBesoinsECS
         '
-        ' AllowUserToAddRows reste à True : Rows.Add(11) plus la ligne de nouvel enregistrement
-        ' donnent les 12 lignes (mois 1 à 12) que remplit le code.
+        Me.DataGridBesoinsECS.AllowUserToAddRows = False
         Me.DataGridBesoinsECS.AllowUserToDeleteRows = False
         Me.DataGridBesoinsECS.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DataGridBesoinsECS.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn3})
@@ -2803,8 +2802,7 @@ Partial Class SoloPACNoyau
         '
         'DataGridBesoinsChauffage
         '
-        ' AllowUserToAddRows reste à True : Rows.Add(11) plus la ligne de nouvel enregistrement
-        ' donnent les 12 lignes (mois 1 à 12) que remplit le code.
+        Me.DataGridBesoinsChauffage.AllowUserToAddRows = False
         Me.DataGridBesoinsChauffage.AllowUserToDeleteRows = False
         Me.DataGridBesoinsChauffage.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DataGridBesoinsChauffage.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn7, Me.DataGridViewTextBoxColumn8, Me.DataGridViewTextBoxColumn9})
@@ -3179,8 +3177,7 @@ Partial Class SoloPACNoyau
         '
         'DataGridBesoinsPiscine
         '
-        ' AllowUserToAddRows reste à True : Rows.Add(11) plus la ligne de nouvel enregistrement
-        ' donnent les 12 lignes (mois 1 à 12) que remplit le code.
+        Me.DataGridBesoinsPiscine.AllowUserToAddRows = False
         Me.DataGridBesoinsPiscine.AllowUserToDeleteRows = False
         Me.DataGridBesoinsPiscine.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DataGridBesoinsPiscine.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn4, Me.DataGridViewTextBoxColumn5, Me.DataGridViewTextBoxColumn6, Me.Tint, Me.Ren, Me.Couv})
