@@ -345,7 +345,7 @@ Partial Public Class SoloPACNoyau
         Dim is_T_solvec As Integer 'Variable de convergence des Temperatures du ballon
 
         Dim app_couche As Integer 'Variable pour le maintien des couches indépendantes
-        Dim Kp(16) As Single
+        Dim Kp(16) As Double
 
         Dim m_ballon_ECS As Integer
 

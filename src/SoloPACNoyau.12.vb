@@ -353,7 +353,7 @@ Partial Public Class SoloPACNoyau
         Dim Stable, NbInversions As Integer
         ' Only indices 1 to 15 are ever set. Layers 8 and 16 are tank tops with nothing above them
         ' to mix with.
-        Dim Inversion(16) As Single
+        Dim Inversion(16) As Double
         Dim TMoyenne As Single
         Dim MessageThomas As String
         Dim CapaCouche_Prechauffage, PerteCouche_Prechauffage, Melange_Prechauffage As Single

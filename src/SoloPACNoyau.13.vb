@@ -571,6 +571,7 @@ Partial Public Class SoloPACNoyau
         QPAC_Prechauffage_Horaire = MassFlowCondenseurPAC_Prechauffage * CpWat * (TFlowCondenseurPAC - TBallon(1, IterPasDeTemps)) * PasDeTemps
         ' Boiler energy is measured against layer 9, where its flow leaves.
         QChaudiere_Horaire = MassFlowChaudiere * CpWat * (TFlowChaudiere - TBallon(9, IterPasDeTemps)) * PasDeTemps
+        Qaux_Horaire = 0
         ' Each exchanger loop is measured from its inlet temperature to the layer it leaves from:
         ' 8 for preheat, 16 for priority.
         QEchPrechauffage_Horaire = DebBoucleBallonPrec * CpWat * (TBallon(8, IterPasDeTemps) - TINBoucleBallonPrec) * PasDeTemps

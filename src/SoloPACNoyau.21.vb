@@ -520,7 +520,7 @@ Partial Public Class SoloPACNoyau
 
                 QRechauffeurBoucle_Horaire = VBouclage_Horaire(Heure) * (TDepBoucle_Reference - TRetBoucle) * CpWat * PasDeTemps
 
-                If TDepBoucle < TDepBoucle_Reference Then
+                If Tcorrige < TDepBoucle_Reference Then
                     MessageWarningTemporaire = "Température de départ de boucle < " & TDepBoucle_Reference & " °C à " & (IterPasDeTemps * PasDeTemps) & " heure : " & TDepBoucle & "°C"
                 End If
 

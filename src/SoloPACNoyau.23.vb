@@ -27,6 +27,7 @@ Partial Public Class SoloPACNoyau
                 Tempo = Tempo & "TBallon6" & vbTab
                 Tempo = Tempo & "TBallon7" & vbTab
                 Tempo = Tempo & "TBallon8" & vbTab
+                Tempo = Tempo & "TBallon9" & vbTab & "TBallon10" & vbTab & "TBallon11" & vbTab & "TBallon12" & vbTab & "TBallon13" & vbTab & "TBallon14" & vbTab & "TBallon15" & vbTab & "TBallon16" & vbTab
                 Tempo = Tempo & "QECS" & vbTab
                 Tempo = Tempo & "StockPrechauffage_Perte" & vbTab
                 Tempo = Tempo & "StockPrioritaire_Perte" & vbTab

@@ -670,10 +670,11 @@ Partial Public Class SoloPACNoyau
         'Fin modif octobre 2016: modification des 4 méthodes de calcul du bouclage.
 
         For Heure = 0 To 8760
-            ' Variant 0 writes only VBouclage_Horaire. Variant 1 sets the nominal loop flow but 0
-            ' system flow, and other variants set both to the nominal flow.
+            ' Variant 0 sets both flows to 0. Variant 1 sets the nominal loop flow but 0 system
+            ' flow, and other variants set both to the nominal flow.
             If Projet.Installation.VarianteBouclage = 0 Then 'vol_VBouclage_Horaire est le débit nominal de bouclage.
                 VBouclage_Horaire(Heure) = 0
+                VBouclageSysteme_Horaire(Heure) = 0
             Else
                 VBouclage_Horaire(Heure) = Projet.Installation.Bouclage_Debit
                 If Projet.Installation.VarianteBouclage = 1 Then 'VBouclageSysteme_Horaire est le débit de bouclage en fonction du type de système (sans ou avec vannes à fermeture.
