@@ -56,7 +56,7 @@ Module Rapport
         ' Génération de l'image du schéma de principe
         ' ____________________________________________
 
-        FileNameRapportImage = System.IO.Directory.GetCurrentDirectory() & "\Rapport\ImageRapport.JPG"
+        FileNameRapportImage = System.IO.Directory.GetCurrentDirectory() & "\Rapport\ImageRapport.jpg"
         ' Every "html" in the path becomes "jpg", not only the extension. For example,
         ' C:\Etudes\projet.html gives C:\Etudes\projet.jpg. Replace compares case-sensitively
         ' here, so a name ending in ".HTML" stays unchanged. In that case the image is first saved
@@ -64,8 +64,9 @@ Module Rapport
         FileDest = Replace(FileNameRapportHTML, "html", "jpg")
 
         ' The logo goes to the same Rapport folder and is linked by the bare name Logo.JPG, so the
-        ' same placement rule as the scheme image applies.
-        FileNameLogo = System.IO.Directory.GetCurrentDirectory() & "\Rapport\Logo.JPG"
+        ' same placement rule as the scheme image applies. The image library takes the path as
+        ' given, so it is built with the system's separator.
+        FileNameLogo = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory(), "Rapport", "Logo.JPG")
 
         ' Each If is tested on its own, so a new scheme value needs its own line. If
         ' VarianteSchema matches none of them, nothing is saved. FileCopy then copies whatever
@@ -101,8 +102,7 @@ Module Rapport
 
         ' The page links the scheme by the bare name ImageRapport.jpg, so the browser looks for it
         ' next to the HTML file. This copy in the working directory's Rapport folder matches that
-        ' only when the report itself is written there. Windows ignores case in file names, so
-        ' .JPG and .jpg name the same file.
+        ' only when the report itself is written there, under the same case as the link.
         FileCopy(FileDest, FileNameRapportImage)
 
 
@@ -944,7 +944,7 @@ Module Rapport
         If ResultString = True Then
             ' The warning image is saved beside the other images and linked by the bare name
             ' Warning.JPG. It is written only when one of the percentages above is below 95.
-            FileimageWarning = System.IO.Directory.GetCurrentDirectory() & "\Rapport\Warning.JPG"
+            FileimageWarning = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory(), "Rapport", "Warning.JPG")
             My.Resources.Warning.Save(FileimageWarning)
             html.AppendLine("    <img src='Warning.JPG' width=50 >")
         End If
