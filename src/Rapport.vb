@@ -60,12 +60,13 @@ Module Rapport
         ' Every "html" in the path becomes "jpg", not only the extension. For example,
         ' C:\Etudes\projet.html gives C:\Etudes\projet.jpg. Replace compares case-sensitively
         ' here, so a name ending in ".HTML" stays unchanged. In that case the image is first saved
-        ' under the report's own name and the final WriteAllText overwrites it.
-        FileDest = Replace(FileNameRapportHTML, "html", "jpg")
+        ' under the report's own name and the final WriteAllText overwrites it. The image library
+        ' takes the path as given, so its separators become the system's.
+        FileDest = Replace(FileNameRapportHTML, "html", "jpg").Replace("\"c, System.IO.Path.DirectorySeparatorChar)
 
         ' The logo goes to the same Rapport folder and is linked by the bare name Logo.JPG, so the
-        ' same placement rule as the scheme image applies. The image library takes the path as
-        ' given, so it is built with the system's separator.
+        ' same placement rule as the scheme image applies, and the path is built with the
+        ' system's separator.
         FileNameLogo = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory(), "Rapport", "Logo.JPG")
 
         ' Each If is tested on its own, so a new scheme value needs its own line. If

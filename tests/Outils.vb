@@ -62,12 +62,12 @@ Module Outils
     End Function
 
     ''' <summary>
-    ''' Ouvre un projet livré par le menu Fichier > Ouvrir, le dialogue validé sur ce fichier ; rend
-    ''' le nombre de messages affichés.
+    ''' Ouvre un projet livré par le menu Fichier > Ouvrir, son nom saisi dans le dialogue ouvert sur
+    ''' le dossier Installations ; rend le nombre de messages affichés.
     ''' </summary>
     Function OuvrirProjet(Nom As String) As Integer
         Dim Fenetre = My.Forms.SoloPACNoyau
-        Fenetre.OpenFileDialog_FichierInstallation.FileName = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Installations", Nom)
+        Fenetre.OpenFileDialog_FichierInstallation.FileName = Nom
         Return FenetresModalesFermees(Sub() Fenetre.OuvrirMenuItem.PerformClick(), DialogResult.OK)
     End Function
 
