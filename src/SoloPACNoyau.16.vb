@@ -403,9 +403,10 @@ QPAC_Prechauffage_Horaire, QChaudiere_Horaire, Qaux_Horaire, QPuiseeBallon_Horai
             QChaudiere_ECS_m(IndexMois) = QChaudiere_ECS_m(IndexMois) + QChaudiere_Horaire / 1000
 
 
-            ' The boiler covers the pool need minus the condenser energy not sent to preheating.
-            ' E.g. 3000 - (2500 - 0) adds 0.5 after division.
-            QChaudiere_Piscine_m(IndexMois) = QChaudiere_Piscine_m(IndexMois) + (QPiscine_Horaire - (QPAC_Condenseur_Horaire - QPAC_Prechauffage_Horaire)) / 1000
+            ' The boiler covers the pool need minus the condenser energy not sent to preheating,
+            ' counted only while the heat pump serves the pool: otherwise that difference is just
+            ' the convergence residual. E.g. 3000 - (2500 - 0) adds 0.5 after division.
+            QChaudiere_Piscine_m(IndexMois) = QChaudiere_Piscine_m(IndexMois) + (QPiscine_Horaire - ON_Piscine * (QPAC_Condenseur_Horaire - QPAC_Prechauffage_Horaire)) / 1000
             ' This is assigned, not accumulated, so the total always equals the two running sums.
             QChaudiere_Total_m(IndexMois) = QChaudiere_ECS_m(IndexMois) + QChaudiere_Piscine_m(IndexMois)
             QPiscine_m(IndexMois) = QPiscine_m(IndexMois) + QPiscine_Horaire / 1000

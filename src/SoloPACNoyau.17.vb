@@ -274,8 +274,8 @@ Partial Public Class SoloPACNoyau
             QRechauffeurBoucle_m(iMois) = QRechauffeurBoucle_m(iMois) + QRechauffeurBoucle_Horaire / 1000
             QChaudiere_ECS_m(iMois) = QChaudiere_ECS_m(iMois) + QChaudiere_Horaire / 1000
             ' The boiler's pool share is the pool demand minus the condenser heat that did not go
-            ' to preheating.
-            QChaudiere_Piscine_m(iMois) = QChaudiere_Piscine_m(iMois) + (QPiscine_Horaire - (QPAC_Condenseur_Horaire - QPAC_Prechauffage_Horaire)) / 1000
+            ' to preheating, counted only while the heat pump serves the pool.
+            QChaudiere_Piscine_m(iMois) = QChaudiere_Piscine_m(iMois) + (QPiscine_Horaire - ON_Piscine * (QPAC_Condenseur_Horaire - QPAC_Prechauffage_Horaire)) / 1000
             ' This is rebuilt from the running monthly sums rather than accumulated, so it always
             ' equals their sum.
             QChaudiere_Total_m(iMois) = QChaudiere_ECS_m(iMois) + QChaudiere_Piscine_m(iMois)

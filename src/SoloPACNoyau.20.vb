@@ -425,6 +425,15 @@ Partial Public Class SoloPACNoyau
             FPAC_m(m) = 0
         Next
 
+        ' Rien ne doit rester du calcul précédent : énergies du pas que certaines variantes
+        ' n'écrivent jamais (boucle en 100, PAC sur ballon prioritaire en 110 et 130), entrées
+        ' condenseur lues au redémarrage de la PAC et état de la régulation du préchauffage.
+        QPAC_Prioritaire_Horaire = 0
+        QBouclage_Horaire = 0
+        QRechauffeurBoucle_Horaire = 0
+        Array.Clear(Tab_TInlet_Cond, 0, Tab_TInlet_Cond.Length)
+        ON_Prechauffage = 0
+
         'Initialisation des variables
         PbConvergence = 0
         NbWarning = 0
