@@ -22,9 +22,10 @@ Public Enum enumTypePiscine
     Enterree = 3
 End Enum
 
-' Type d'émetteur de chauffage (Type_Emetteur : 1 pour le plancher chauffant)
+' Type d'émetteur de chauffage (Type_Emetteur : 0 pour les radiateurs basse température, 1 pour
+' le plancher chauffant)
 Public Enum enumTypeEmetteur
-    Basse_T = 1
+    Basse_T = 0
 End Enum
 
 ' Origine des besoins de la piscine (Piscine_OptionCalcul : 0 pour le fichier de charge horaire)

@@ -126,7 +126,7 @@ Partial Public Class SoloPACNoyau
             Chauffage_TInt(Heure) = FichierBesoinsChauffage.TIntCons_m(iter_m)
             ' Equilibre des Besoins
             Besoins_j = Batiment_UA * (Chauffage_TInt(Heure) - T2m(Heure)) - Batiment_Asol * GVertical(Heure) / 1000 - Batiment_Aint
-            If Besoins_j > 0 And Chauffage_TInt(Heure - 1) = FichierBesoinsChauffage.TIntCons_m(Iter_m) Then ' Déclenchement du Chauffage sans décalage temporel
+            If Besoins_j > 0 And Chauffage_TInt(Heure - 1) <= FichierBesoinsChauffage.TIntCons_m(Iter_m) Then ' Déclenchement du Chauffage sans décalage temporel
                 Chauffage_Besoins(Heure) = Besoins_j
             End If
             If Besoins_j > 0 And Chauffage_TInt(Heure - 1) > FichierBesoinsChauffage.TIntCons_m(iter_m) Then ' Déclenchement du Chauffage avec décalage temporel

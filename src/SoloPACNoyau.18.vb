@@ -36,7 +36,7 @@ Partial Public Class SoloPACNoyau
         Dim IterCouche As Integer
         Dim BCL_ConditionCL As Integer
         Dim IterBoucle As Integer
-        Dim Debit_Conditions_CL(0 To 8) As Single
+        Dim Debit_Conditions_CL(0 To 8) As Double
         Dim TMoyStock As Single
         Dim Message As String
 

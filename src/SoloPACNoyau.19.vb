@@ -18,7 +18,7 @@ Partial Public Class SoloPACNoyau
     ByRef StockPrioritaire_Perte_Horaire As Single)
 
 
-        Dim alpha(16) As Single
+        Dim alpha(16) As Double
         Dim TmoyStockPrechauffage, TmoyStockPrioritaire As Single
         Dim message As String
 
@@ -472,7 +472,7 @@ Partial Public Class SoloPACNoyau
                 ' Converts power to energy for the step, so Bilan2 adds like with like.
                 Pabs_Horaire = Pabs_Horaire * PasDeTemps
                 'calcul energies envoyee par l'ECS  au mitigeur
-                QECS_Puisage_Horaire = VECS_Horaire_PointPuisage(Heure) * CpWat * (TMeila - TEF_Horaire(Heure)) * PasDeTemps
+                QECS_Puisage_Horaire = VECS_Horaire_PointPuisage(Heure) * CpWat * (TEF_Reference - TEF_Horaire(Heure)) * PasDeTemps
                 BesoinsECS_Horaire = VECS_Horaire_PointPuisage(Heure) * CpWat * (FichierBesoinsECS.TECS_m(MoisActif) - TEF_Horaire(Heure)) * PasDeTemps
 
 

@@ -60,7 +60,7 @@ Partial Public Class SoloPACNoyau
 
         Dim i, Nb As Integer
         'Tableau Q contient les échanges enthalpiques entre les différentes couches du ballon
-        Dim Q(16) As Single
+        Dim Q(16) As Double
         Dim Tconvergence As Single
         Dim Pb As String
         Dim Const1, Const2, Const3, Const4, Const5, Const6 As Single

@@ -244,7 +244,7 @@ Partial Public Class SoloPACNoyau
         ' Annual ratios are recomputed from annual sums, not averaged from the monthly ratios.
         ' Months with more energy therefore weigh more in the yearly figure.
         If (QPAC_Condenseur_m(13) + Qaux_m(13) + QChaudiere_Total_m(13) + QRechauffeurBoucle_m(13)) > 0 Then
-            FSAV_m(13) = 1 - (Pabs_m(13) + WAux_m(13) + Qaux_m(13) + QChaudiere_Total_m(13) + QRechauffeurBoucle_m(13)) / (QPAC_Condenseur_m(13) + Qaux_m(13) + QChaudiere_Total_m(13) + QRechauffeurBoucle_m(13))
+            FSAV_m(13) = 1 - (Pabs_m(13) + WAux_m(13) + Qaux_m(13) + QauxChauffage_m(13) + QChaudiere_Total_m(13) + QRechauffeurBoucle_m(13)) / (QPAC_Condenseur_m(13) + Qaux_m(13) + QauxChauffage_m(13) + QChaudiere_Total_m(13) + QRechauffeurBoucle_m(13))
         Else
             FSAV_m(13) = 0
         End If

@@ -563,7 +563,7 @@ Partial Public Class SoloPACNoyau
             TempDouble = Batiment_UA * (Chauffage_TInt(Heure) - T2m(Heure)) - Batiment_Asol * GVertical(Heure) / 1000 - Batiment_Aint
 
             'Applique le système de chauffage
-            If TempDouble > 0 And Chauffage_TInt(Heure - 1) = FichierBesoinsChauffage.TIntCons_m(m) Then
+            If TempDouble > 0 And Chauffage_TInt(Heure - 1) <= FichierBesoinsChauffage.TIntCons_m(m) Then
                 Chauffage_Besoins(Heure) = CSng(TempDouble)
             End If
 
