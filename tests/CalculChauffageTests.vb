@@ -14,14 +14,6 @@ Public Class CalculChauffageTests
         End Get
     End Property
 
-    Private Shared Function Mensuel(Nom As String) As Single()
-        Return CType(Champ(Fenetre, Nom), Single())
-    End Function
-
-    Private Shared Function Texte(Nom As String) As String
-        Return CStr(Champ(Fenetre, Nom))
-    End Function
-
     Private Shared Function Dossier(Nom As String) As String
         Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Nom)
     End Function
@@ -144,16 +136,8 @@ Public Class CalculChauffageTests
         End If
         Assert.InRange(Couverture, 95, 100)
 
-        ' Grille détaillée : 12 mois et l'année, toutes les cellules numériques
         Dim Grille = Fenetre.DataGridAffichage
-        For Ligne = 0 To 12
-            Assert.Equal(If(Ligne = 12, "TOTAL", CStr(Ligne + 1)), CStr(Grille.Rows(Ligne).Cells(0).Value))
-            For Colonne = 1 To 40
-                Dim Valeur As Double
-                Assert.True(Double.TryParse(CStr(Grille.Rows(Ligne).Cells(Colonne).Value), NumberStyles.Float, CultureInfo.CurrentCulture, Valeur) AndAlso Not Double.IsNaN(Valeur),
-                            "Cellule " & Ligne & ", " & Colonne & " : " & CStr(Grille.Rows(Ligne).Cells(Colonne).Value))
-            Next
-        Next
+        VerifierGrilleResultats(Grille)
         Dim Total = Grille.Rows(12)
         Assert.Equal(CStr(Int(R("QPAC_Condenseur_m")(13))), CStr(Total.Cells(20).Value))
         Assert.Equal(CStr(Int(R("QChaudiere_Total_m")(13))), CStr(Total.Cells(11).Value))

@@ -13,14 +13,6 @@ Public Class CalculECSTests
         End Get
     End Property
 
-    Private Shared Function Mensuel(Nom As String) As Single()
-        Return CType(Champ(Fenetre, Nom), Single())
-    End Function
-
-    Private Shared Function Texte(Nom As String) As String
-        Return CStr(Champ(Fenetre, Nom))
-    End Function
-
     ' Clic sur Calcul comme l'utilisateur ; le calcul ne doit afficher aucun message
     Private Shared Sub Calculer()
         Assert.Equal(0, FenetresModalesFermees(Sub() Fenetre.ButtonModification.PerformClick()))
@@ -82,16 +74,8 @@ Public Class CalculECSTests
             Assert.InRange(R("FPAC_m")(m), 0.0F, 1.0F)
         Next
 
-        ' Grille détaillée : 12 mois et l'année, toutes les cellules numériques
         Dim Grille = Fenetre.DataGridAffichage
-        For Ligne = 0 To 12
-            Assert.Equal(If(Ligne = 12, "TOTAL", CStr(Ligne + 1)), CStr(Grille.Rows(Ligne).Cells(0).Value))
-            For Colonne = 1 To 40
-                Dim Valeur As Double
-                Assert.True(Double.TryParse(CStr(Grille.Rows(Ligne).Cells(Colonne).Value), NumberStyles.Float, CultureInfo.CurrentCulture, Valeur) AndAlso Not Double.IsNaN(Valeur),
-                            "Cellule " & Ligne & ", " & Colonne & " : " & CStr(Grille.Rows(Ligne).Cells(Colonne).Value))
-            Next
-        Next
+        VerifierGrilleResultats(Grille)
         Assert.Equal(CStr(Int(R("BesoinsECS_m")(13))), CStr(Grille.Rows(12).Cells(6).Value))
         Assert.Equal(CStr(Int(R("QPAC_Condenseur_m")(13))), CStr(Grille.Rows(12).Cells(20).Value))
 

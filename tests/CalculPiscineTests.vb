@@ -78,16 +78,8 @@ Public Class CalculPiscineTests
         Next
         Assert.True(F.QPAC_Condenseur_m(13) > 0 AndAlso F.Gain_Capteur_m(13) > 0)
 
-        ' Grille détaillée : 12 mois et l'année, toutes les cellules numériques
         Dim Grille = F.DataGridAffichage
-        For Ligne = 0 To 12
-            Assert.Equal(If(Ligne = 12, "TOTAL", CStr(Ligne + 1)), CStr(Grille.Rows(Ligne).Cells(0).Value))
-            For Colonne = 1 To 40
-                Dim Valeur As Double
-                Assert.True(Double.TryParse(CStr(Grille.Rows(Ligne).Cells(Colonne).Value), NumberStyles.Float, CultureInfo.CurrentCulture, Valeur) AndAlso Not Double.IsNaN(Valeur),
-                            "Cellule " & Ligne & ", " & Colonne & " : " & CStr(Grille.Rows(Ligne).Cells(Colonne).Value))
-            Next
-        Next
+        VerifierGrilleResultats(Grille)
         Assert.Equal(CStr(Int(F.QPiscine_m(13))), CStr(Grille.Rows(12).Cells(31).Value))
         Assert.Equal(CStr(Int(F.QPAC_Condenseur_m(13))), CStr(Grille.Rows(12).Cells(20).Value))
 

@@ -9,6 +9,27 @@ Module Outils
         Return Objet.GetType().GetField(Nom, Membres).GetValue(Objet)
     End Function
 
+    ' Tableau mensuel (indices 1 à 12, 13 pour l'année) ou texte privé de la fenêtre principale
+    Function Mensuel(Nom As String) As Single()
+        Return CType(Champ(My.Forms.SoloPACNoyau, Nom), Single())
+    End Function
+
+    Function Texte(Nom As String) As String
+        Return CStr(Champ(My.Forms.SoloPACNoyau, Nom))
+    End Function
+
+    ' Grille détaillée des résultats : 12 mois et l'année, toutes les cellules numériques
+    Sub VerifierGrilleResultats(Grille As DataGridView)
+        For Ligne = 0 To 12
+            Assert.Equal(If(Ligne = 12, "TOTAL", CStr(Ligne + 1)), CStr(Grille.Rows(Ligne).Cells(0).Value))
+            For Colonne = 1 To 40
+                Dim Valeur As Double
+                Assert.True(Double.TryParse(CStr(Grille.Rows(Ligne).Cells(Colonne).Value), Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, Valeur) AndAlso Not Double.IsNaN(Valeur),
+                            "Cellule " & Ligne & ", " & Colonne & " : " & CStr(Grille.Rows(Ligne).Cells(Colonne).Value))
+            Next
+        Next
+    End Sub
+
     Function Appeler(Objet As Object, Nom As String, ParamArray Arguments() As Object) As Object
         Return Objet.GetType().GetMethod(Nom, Membres).Invoke(Objet, Arguments)
     End Function
