@@ -361,7 +361,11 @@ Partial Public Class SoloPACNoyau
         End If
 
         ' The project is displayed before Calcul so the simulation runs on the freshly read files.
+        ' The field handlers are held off meanwhile, as when a project is opened, so the combos
+        ' being filled do not write their previous values back into the project.
+        DemarrageProjet = True
         Call Affiche_Projet()
+        DemarrageProjet = False
         Call Calcul()
 
     End Sub

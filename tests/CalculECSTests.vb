@@ -162,6 +162,22 @@ Public Class CalculECSTests
     End Sub
 
     <Fact>
+    Sub Calcul_SystèmeEtBouclageChoisisDansLesListesDeLaSynthèse_CalculeLeurPaire()
+        DemarrerFenetre()
+        Try
+            Assert.Equal(0, OuvrirProjet("Exemple30.xml"))
+            Fenetre.ListBoxSysteme.SelectedIndex = Fenetre.ListBoxSysteme.FindString("10")
+            Fenetre.ListBoxBouclage.SelectedIndex = Fenetre.ListBoxBouclage.FindString("2")
+            Calculer()
+            Assert.Equal(12, CInt(Champ(Fenetre, "VarianteCalcul")))
+            Assert.Contains("VarianteCalcul =12", Fenetre.TextBoxData.Text)
+            Assert.Equal({"10", "2"}, {CStr(Fenetre.ListBoxSysteme.SelectedItem), CStr(Fenetre.ListBoxBouclage.SelectedItem)})
+        Finally
+            FermerFenetre()
+        End Try
+    End Sub
+
+    <Fact>
     Sub Calcul10_BouclageAvecRéchauffeur_CaseSauveCochée_ÉcritLesFichiersDeTempoSansFausseAlerte()
         DemarrerFenetre()
         Try
