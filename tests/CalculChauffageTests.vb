@@ -8,12 +8,6 @@ Imports System.Globalization
 ''' </summary>
 Public Class CalculChauffageTests
 
-    Private Shared ReadOnly Property Fenetre As SoloPACNoyau
-        Get
-            Return My.Forms.SoloPACNoyau
-        End Get
-    End Property
-
     Private Shared Function Dossier(Nom As String) As String
         Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Nom)
     End Function
@@ -27,7 +21,7 @@ Public Class CalculChauffageTests
     Private Shared Sub Calculer()
         IO.File.Delete(Texte("FileNameResultatHTML"))
         IO.File.Delete(Texte("FileNameRapport"))
-        Assert.Equal(0, FenetresModalesFermees(Sub() Fenetre.ButtonModification.PerformClick()))
+        Outils.Calculer()
     End Sub
 
     Private Shared Sub Ouvrir(Variante As Integer)

@@ -8,17 +8,6 @@ Imports System.Globalization
 ''' </summary>
 Public Class CalculPiscineTests
 
-    Private Shared ReadOnly Property Fenetre As SoloPACNoyau
-        Get
-            Return My.Forms.SoloPACNoyau
-        End Get
-    End Property
-
-    ' Clic sur Calcul comme l'utilisateur ; le calcul ne doit afficher aucun message
-    Private Shared Sub Calculer()
-        Assert.Equal(0, FenetresModalesFermees(Sub() Fenetre.ButtonModification.PerformClick()))
-    End Sub
-
     Private Shared Sub OuvrirEtCalculer(Variante As Integer)
         Assert.Equal(0, OuvrirProjet("Exemple" & Variante & ".xml"))
         Assert.Equal(Variante, Fenetre.Projet.Installation.VarianteSysteme)

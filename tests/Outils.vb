@@ -5,6 +5,18 @@ Module Outils
 
     Private Const Membres As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
 
+    ' Fenêtre principale, instance par défaut
+    ReadOnly Property Fenetre As SoloPACNoyau
+        Get
+            Return My.Forms.SoloPACNoyau
+        End Get
+    End Property
+
+    ' Clic sur Calcul comme l'utilisateur ; le calcul ne doit afficher aucun message
+    Sub Calculer()
+        Assert.Equal(0, FenetresModalesFermees(Sub() Fenetre.ButtonModification.PerformClick()))
+    End Sub
+
     Function Champ(Objet As Object, Nom As String) As Object
         Return Objet.GetType().GetField(Nom, Membres).GetValue(Objet)
     End Function
