@@ -13,16 +13,19 @@ Partial Public Class FichierBesoins
     Private Sub Modification_Texte_Reel_Piscine(sender As Object, e As EventArgs) Handles TextBox_TPiscine1.TextChanged, TextBox_TPiscine2.TextChanged, TextBox_TPiscine3.TextChanged, TextBox_TPiscine4.TextChanged, TextBox_TPiscine5.TextChanged, TextBox_TPiscine6.TextChanged, TextBox_TPiscine7.TextChanged, TextBox_TPiscine8.TextChanged, TextBox_TPiscine9.TextChanged, TextBox_TPiscine10.TextChanged, TextBox_TPiscine11.TextChanged, TextBox_TPiscine12.TextChanged, TextBox_TInt1.TextChanged, TextBox_TInt2.TextChanged, TextBox_TInt3.TextChanged, TextBox_TInt4.TextChanged, TextBox_TInt5.TextChanged, TextBox_TInt6.TextChanged, TextBox_TInt7.TextChanged, TextBox_TInt8.TextChanged, TextBox_TInt9.TextChanged, TextBox_TInt10.TextChanged, TextBox_TInt11.TextChanged, TextBox_TInt12.TextChanged, TextBox_Renouv1.TextChanged, TextBox_Renouv2.TextChanged, TextBox_Renouv3.TextChanged, TextBox_Renouv4.TextChanged, TextBox_Renouv5.TextChanged, TextBox_Renouv6.TextChanged, TextBox_Renouv7.TextChanged, TextBox_Renouv8.TextChanged, TextBox_Renouv9.TextChanged, TextBox_Renouv10.TextChanged, TextBox_Renouv11.TextChanged, TextBox_Renouv12.TextChanged, TextBox_Decouv1.TextChanged, TextBox_Decouv2.TextChanged, TextBox_Decouv3.TextChanged, TextBox_Decouv4.TextChanged, TextBox_Decouv5.TextChanged, TextBox_Decouv6.TextChanged, TextBox_Decouv7.TextChanged, TextBox_Decouv8.TextChanged, TextBox_Decouv9.TextChanged, TextBox_Decouv10.TextChanged, TextBox_Decouv11.TextChanged, TextBox_Decouv12.TextChanged, TextBox_Couv1.TextChanged, TextBox_Couv2.TextChanged, TextBox_Couv3.TextChanged, TextBox_Couv4.TextChanged, TextBox_Couv5.TextChanged, TextBox_Couv6.TextChanged, TextBox_Couv7.TextChanged, TextBox_Couv8.TextChanged, TextBox_Couv9.TextChanged, TextBox_Couv10.TextChanged, TextBox_Couv11.TextChanged, TextBox_Couv12.TextChanged
         ' Every box of the grid is wired to this one handler, and each call re-reads all sixty
         ' boxes, not only the sender. Any keystroke therefore rewrites the whole pool needs data
-        ' from the screen. The number in a box name is the month and the array index, 1 to 12.
+        ' from the screen, unless the sender is left empty or holds a lone "-" while being typed.
+        ' The number in a box name is the month and the array index, 1 to 12.
         ' Slot 0 of each array is never written here, so each array needs an upper bound of at
         ' least 12.
+        Dim SaisieEnCours As String = DirectCast(sender, TextBox).Text.Trim()
+        If SaisieEnCours = "" OrElse SaisieEnCours = "-" Then Exit Sub
         Try
             Me.FichierBesoinsPiscine.Piscine_TPiscine(1) = Convert.ToDouble(TextBox_TPiscine1.Text)
         Catch ex As Exception
             ' Any exception lands here, not only a bad format. That includes an empty box, a lone
-            ' "-" typed before a negative number, and a value beyond the range of a Double. So
-            ' clearing a box to retype it, or starting a negative entry with the minus sign, puts
-            ' 0 back at once. The Integer 0 becomes the text "0".
+            ' "-" typed before a negative number, and a value beyond the range of a Double. So a
+            ' box left empty or holding a lone "-" while another box changes is set back to 0.
+            ' The Integer 0 becomes the text "0".
             TextBox_TPiscine1.Text = 0
         End Try
         ' Each box has its own Try block. A failure in one box resets only that box and does not

@@ -153,11 +153,11 @@ Public Class FichierBesoinsTests
             Fenetre.TextBox_CoefSaiso02.Text = "x"
             Assert.Equal("1", Fenetre.TextBox_CoefSaiso02.Text)
             Assert.Equal("540", Fenetre.TextBox_VECS02.Text)
-            ' Chauffage et piscine : la case revient à 0
+            ' Chauffage : la case revient à 0 ; piscine : un « - » en cours de frappe reste
             Fenetre.TextBox_BCH03.Text = "abc"
             Assert.Equal("0", Fenetre.TextBox_BCH03.Text)
             Fenetre.TextBox_TPiscine3.Text = "-"
-            Assert.Equal("0", Fenetre.TextBox_TPiscine3.Text)
+            Assert.Equal("-", Fenetre.TextBox_TPiscine3.Text)
         Finally
             FermerFenetres()
         End Try
