@@ -148,7 +148,7 @@ Partial Public Class SoloPACNoyau
             If MValeurPrio1 = 1 Then
                 EchangeurValeurPrio1 = (EchangeurValeurPrec1 / (EchangeurValeurPrec1 + 1))
             Else
-                EchangeurValeurPrio1 = 1 - (System.Math.Exp(-EchangeurValeurPrec1 * (1 + MValeurPrio1))) / (1 + MValeurPrio1)
+                EchangeurValeurPrio1 = (1 - System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1))) / (1 - MValeurPrio1 * System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1)))
             End If
 
             'phase 2 : calcul de la différence de température
@@ -171,7 +171,7 @@ Partial Public Class SoloPACNoyau
             If MValeurPrio1 = 1 Then
                 EchangeurValeurPrio1 = (EchangeurValeurPrec1 / (EchangeurValeurPrec1 + 1))
             Else
-                EchangeurValeurPrio1 = 1 - (System.Math.Exp(-EchangeurValeurPrec1 * (1 + MValeurPrio1))) / (1 + MValeurPrio1)
+                EchangeurValeurPrio1 = (1 - System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1))) / (1 - MValeurPrio1 * System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1)))
             End If
 
             'phase 2 : calcul de la différence de température
@@ -219,7 +219,7 @@ Partial Public Class SoloPACNoyau
                         If MValeur_rc = 1 Then
                             EchangeurValeurPrio1 = (EchangeurValeur_rc / (EchangeurValeur_rc + 1))
                         Else
-                            EchangeurValeurPrio1 = 1 - (System.Math.Exp(-EchangeurValeur_rc * (1 + MValeur_rc))) / (1 + MValeur_rc)
+                            EchangeurValeurPrio1 = (1 - System.Math.Exp(-EchangeurValeur_rc * (1 - MValeur_rc))) / (1 - MValeur_rc * System.Math.Exp(-EchangeurValeur_rc * (1 - MValeur_rc)))
                         End If
 
                         'phase 2 : calcul de la différence de température
@@ -454,7 +454,7 @@ Partial Public Class SoloPACNoyau
             If MValeurPrio1 = 1 Then
                 EchangeurValeurPrio1 = (EchangeurValeurPrec1 / (EchangeurValeurPrec1 + 1))
             Else
-                EchangeurValeurPrio1 = 1 - (System.Math.Exp(-EchangeurValeurPrec1 * (1 + MValeurPrio1))) / (1 + MValeurPrio1)
+                EchangeurValeurPrio1 = (1 - System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1))) / (1 - MValeurPrio1 * System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1)))
             End If
 
             'phase 2 : calcul de la différence de température
@@ -477,7 +477,7 @@ Partial Public Class SoloPACNoyau
             If MValeurPrio1 = 1 Then
                 EchangeurValeurPrio1 = (EchangeurValeurPrec1 / (EchangeurValeurPrec1 + 1))
             Else
-                EchangeurValeurPrio1 = 1 - (System.Math.Exp(-EchangeurValeurPrec1 * (1 + MValeurPrio1))) / (1 + MValeurPrio1)
+                EchangeurValeurPrio1 = (1 - System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1))) / (1 - MValeurPrio1 * System.Math.Exp(-EchangeurValeurPrec1 * (1 - MValeurPrio1)))
             End If
 
             'phase 2 : calcul de la différence de température
@@ -522,7 +522,7 @@ Partial Public Class SoloPACNoyau
                         If MValeur_rc = 1 Then
                             EchangeurValeurPrio1 = (EchangeurValeur_rc / (EchangeurValeur_rc + 1))
                         Else
-                            EchangeurValeurPrio1 = 1 - (System.Math.Exp(-EchangeurValeur_rc * (1 + MValeur_rc))) / (1 + MValeur_rc)
+                            EchangeurValeurPrio1 = (1 - System.Math.Exp(-EchangeurValeur_rc * (1 - MValeur_rc))) / (1 - MValeur_rc * System.Math.Exp(-EchangeurValeur_rc * (1 - MValeur_rc)))
                         End If
 
                         'phase 2 : calcul de la différence de température
