@@ -141,7 +141,7 @@ Partial Public Class SoloPACNoyau
             If eff_Prio = 1 Then
                 eff_Prio = rech_Prio / (rech_Prio + 1)
             Else
-                eff_Prio = 1 - Math.Exp(-rech_Prio * (1 + eff_Prio)) / (1 + eff_Prio)
+                eff_Prio = (1 - Math.Exp(-rech_Prio * (1 - eff_Prio))) / (1 - eff_Prio * Math.Exp(-rech_Prio * (1 - eff_Prio)))
             End If
             QEch_Prio = mcp_Prio * (TEntreeEchPrio - T18(IterPasDeTemps))   'Energie produite par l'ECS rédressée par le Stockage Prioritaire
             QEch_Prio = eff_Prio * QEch_Prio
@@ -155,7 +155,7 @@ Partial Public Class SoloPACNoyau
             If eff_Prio = 1 Then
                 eff_Prio = rech_Prio / (rech_Prio + 1)
             Else
-                eff_Prio = 1 - Math.Exp(-rech_Prio * (1 + eff_Prio)) / (1 + eff_Prio)
+                eff_Prio = (1 - Math.Exp(-rech_Prio * (1 - eff_Prio))) / (1 - eff_Prio * Math.Exp(-rech_Prio * (1 - eff_Prio)))
             End If
             QEch_Prio_Maxi = mcp_Prio * (TEntreeEchPrio - T18(IterPasDeTemps))   'Energie produite par l'ECS rédressée par le Stockage Prioritaire
             QEch_Prio_Maxi = eff_Prio * QEch_Prio_Maxi
@@ -191,7 +191,7 @@ Partial Public Class SoloPACNoyau
                     If eff_Prio = 1 Then
                         eff_Prio = rech_Prio / (rech_Prio + 1)
                     Else
-                        eff_Prio = 1 - Math.Exp(-rech_Prio * (1 + eff_Prio)) / (1 + eff_Prio)
+                        eff_Prio = (1 - Math.Exp(-rech_Prio * (1 - eff_Prio))) / (1 - eff_Prio * Math.Exp(-rech_Prio * (1 - eff_Prio)))
                     End If
                     QEchMoy = mcp_Prio * (TEntreeEchPrio - T18(IterPasDeTemps))
                     QEchMoy = eff_Prio * QEchMoy
@@ -223,16 +223,15 @@ Partial Public Class SoloPACNoyau
 
             'Recherche de la solution finale
             T19(IterPasDeTemps) = T18(IterPasDeTemps) + QEch_Prio_Maxi / ((VECS_Horaire_Systeme(Heure) + VBouclage_Horaire(Heure)) * CpWat)
-            ' The tank-side nodes are evaluated at DebBoucleBallonPrioMaxi, the upper bracket end
-            ' left by the search.
-            T17(IterPasDeTemps) = (DebBoucleBallonPrioMaxi * CpWat - InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4) * TBallon(16, IterPasDeTemps - 1) + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 2 * Projet.Installation.StockPrioritaire_Tenv
-            T17(IterPasDeTemps) = T17(IterPasDeTemps) / (DebBoucleBallonPrioMaxi * CpWat + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4)
+            ' The tank-side nodes are evaluated at DebitCalcul, the flow chosen by the search.
+            T17(IterPasDeTemps) = (DebitCalcul * CpWat - InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4) * TBallon(16, IterPasDeTemps - 1) + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 2 * Projet.Installation.StockPrioritaire_Tenv
+            T17(IterPasDeTemps) = T17(IterPasDeTemps) / (DebitCalcul * CpWat + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4)
 
             ' Tank-side outlet of the exchanger; the return leg below then gives T16, the
             ' temperature entering the tank.
-            T15(IterPasDeTemps) = T17(IterPasDeTemps) - QEch_Prio_Maxi / (DebBoucleBallonPrioMaxi * CpWat)
-            T16(IterPasDeTemps) = (DebBoucleBallonPrioMaxi * CpWat - InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4) * T15(IterPasDeTemps) + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 2 * Projet.Installation.StockPrioritaire_Tenv
-            T16(IterPasDeTemps) = T16(IterPasDeTemps) / (DebBoucleBallonPrioMaxi * CpWat + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4)
+            T15(IterPasDeTemps) = T17(IterPasDeTemps) - QEch_Prio_Maxi / (DebitCalcul * CpWat)
+            T16(IterPasDeTemps) = (DebitCalcul * CpWat - InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4) * T15(IterPasDeTemps) + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 2 * Projet.Installation.StockPrioritaire_Tenv
+            T16(IterPasDeTemps) = T16(IterPasDeTemps) / (DebitCalcul * CpWat + InstallationCalcul.ETPrio_Circuit_KL * Projet.Installation.ETPrio_Circuit_Long / 4)
 
             'Calcul des pertes des pipes entre le ballon réchauffeur et le point d'utilisation
             QPipeECSInstPrec_Horaire = InstallationCalcul.ETPrec_Circuit_KL * Projet.Installation.ETPrec_Circuit_Long * (0.25 * (TBallon(8, IterPasDeTemps - 1) + T13(IterPasDeTemps) + T11(IterPasDeTemps) + T12(IterPasDeTemps)) - Projet.Installation.StockPrechauffage_Tenv) * PasDeTemps
@@ -295,7 +294,7 @@ Partial Public Class SoloPACNoyau
             If eff_Prio = 1 Then
                 eff_Prio = rech_Prio / (rech_Prio + 1)
             Else
-                eff_Prio = 1 - Math.Exp(-rech_Prio * (1 + eff_Prio)) / (1 + eff_Prio)
+                eff_Prio = (1 - Math.Exp(-rech_Prio * (1 - eff_Prio))) / (1 - eff_Prio * Math.Exp(-rech_Prio * (1 - eff_Prio)))
             End If
             ' The hot inlet is last step's T17, held fixed for every flow tried; the draw branch
             ' instead recomputes it per flow.
@@ -309,7 +308,7 @@ Partial Public Class SoloPACNoyau
             If eff_Prio = 1 Then
                 eff_Prio = rech_Prio / (rech_Prio + 1)
             Else
-                eff_Prio = 1 - Math.Exp(-rech_Prio * (1 + eff_Prio)) / (1 + eff_Prio)
+                eff_Prio = (1 - Math.Exp(-rech_Prio * (1 - eff_Prio))) / (1 - eff_Prio * Math.Exp(-rech_Prio * (1 - eff_Prio)))
             End If
             QEch_Prio_Maxi = mcp_Prio * (T17(IterPasDeTemps - 1) - T18(IterPasDeTemps))   'Energie produite par l'ECS rédressée par le Stockage Prioritaire
             QEch_Prio_Maxi = eff_Prio * QEch_Prio_Maxi
@@ -337,7 +336,7 @@ Partial Public Class SoloPACNoyau
                     If eff_Prio = 1 Then
                         eff_Prio = rech_Prio / (rech_Prio + 1)
                     Else
-                        eff_Prio = 1 - Math.Exp(-rech_Prio * (1 + eff_Prio)) / (1 + eff_Prio)
+                        eff_Prio = (1 - Math.Exp(-rech_Prio * (1 - eff_Prio))) / (1 - eff_Prio * Math.Exp(-rech_Prio * (1 - eff_Prio)))
                     End If
                     QEchMoy = mcp_Prio * (T17(IterPasDeTemps - 1) - T18(IterPasDeTemps))
                     QEchMoy = eff_Prio * QEchMoy
