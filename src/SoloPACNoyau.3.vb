@@ -140,14 +140,9 @@ Partial Public Class SoloPACNoyau
     Private Sub OuvrirMenuItem_Click(sender As Object, e As EventArgs) Handles OuvrirMenuItem.Click
         If OpenFileDialog_FichierInstallation.ShowDialog() = DialogResult.OK Then
             FileNameInstallation = OpenFileDialog_FichierInstallation.FileName
-            ' Replace works on the whole path and changes every match, folder names included.
             ' Example: ...\Installations\Maison.xml gives ...\Rapport\Maison.html, then
             ' ...\Rapport\MaisonResultat.html.
-            FileNameRapportHTML = Replace(FileNameInstallation, "Installations", "Rapport")
-            FileNameRapportHTML = Replace(FileNameRapportHTML, "xml", "html")
-            ' Replace is case-sensitive, so a name ending in .XML keeps its extension and the
-            ' result path then equals the report path.
-            FileNameResultatHTML = Replace(FileNameRapportHTML, ".html", "Resultat.html")
+            NommeRapports()
             DemarrageProjet = True
             Charge_Projet(FileNameInstallation)
             Affiche_Projet()
@@ -157,27 +152,42 @@ Partial Public Class SoloPACNoyau
     End Sub
 
     Private Sub EnregistrerMenuItem_Click(sender As Object, e As EventArgs) Handles EnregistrerMenuItem.Click
-        ' Saves under the last opened or saved name, which is Nothing if no project has been
-        ' opened.
-        Sauve_Projet(FileNameInstallation)
+        ' Saves under the last opened or saved name; with no name yet, Save As asks for one.
+        If String.IsNullOrEmpty(FileNameInstallation) Then
+            EnregistrersousMenuItem_Click(sender, e)
+        Else
+            Sauve_Projet(FileNameInstallation)
+        End If
     End Sub
 
     Private Sub EnregistrersousMenuItem_Click(sender As Object, e As EventArgs) Handles EnregistrersousMenuItem.Click
         SaveFileDialog.InitialDirectory = Directory.GetCurrentDirectory + "\Installations"
-        ' The dialog result is not checked: the save is skipped only when FileName is empty, and
-        ' the report paths below are rebuilt from whatever name it holds.
-        SaveFileDialog.ShowDialog()
+        ' The save and the report paths are updated only when a file name is confirmed.
+        If SaveFileDialog.ShowDialog() <> DialogResult.OK Then
+            Exit Sub
+        End If
         FileNameInstallation = SaveFileDialog.FileName
         If FileNameInstallation <> "" Then
             Sauve_Projet(FileNameInstallation)
         End If
-        FileNameRapportHTML = Replace(FileNameInstallation, "Installations", "Rapport")
-        FileNameRapportHTML = Replace(FileNameRapportHTML, "xml", "html")
-        FileNameResultatHTML = Replace(FileNameRapportHTML, ".html", "Resultat.html")
+        NommeRapports()
+    End Sub
+
+    Private Sub NommeRapports()
+        Dim Dossier As String = Path.GetDirectoryName(FileNameInstallation)
+        Dim Nom As String = Path.GetFileNameWithoutExtension(FileNameInstallation)
+        If String.Equals(Path.GetFileName(Dossier), "Installations", StringComparison.OrdinalIgnoreCase) Then
+            Dossier = Path.Combine(Path.GetDirectoryName(Dossier), "Rapport")
+        End If
+        FileNameRapportHTML = Path.Combine(Dossier, Nom + ".html")
+        FileNameResultatHTML = Path.Combine(Dossier, Nom + "Resultat.html")
     End Sub
 
     Private Sub GenererRapportHTMLMenuItem_Click(sender As Object, e As EventArgs) Handles GenererRapportHTMLMenuItem.Click
         ' Génération du rapport au format HTML
+        If String.IsNullOrEmpty(FileNameRapportHTML) Then
+            Exit Sub
+        End If
         Rapport.GenereRapportHTML(FileNameRapportHTML)
 
         ' With UseShellExecute the file opens in the program Windows associates with its

@@ -105,4 +105,25 @@ Public Class ProjetTests
         End Try
     End Sub
 
+    <Fact>
+    Sub EnregistrerSansNomOuAnnule_NEcritRienEtGardeLeNom()
+        DemarrerFenetre()
+        Dim Fenetre = My.Forms.SoloPACNoyau
+        Try
+            ' Aucun projet ouvert : Enregistrer demande un nom, Générer rapport ne fait rien
+            Assert.Equal(1, FenetresModalesFermees(Sub() Fenetre.EnregistrerMenuItem.PerformClick()))
+            Fenetre.GenererRapportHTMLMenuItem.PerformClick()
+            ' Enregistrer sous annulé n'écrit rien et laisse au projet ouvert son nom
+            OuvrirProjet("Exemple10.xml")
+            Dim Nom As String = Texte("FileNameInstallation")
+            Dim Contenu As String = IO.File.ReadAllText(Nom)
+            Fenetre.TextBoxNbCapteurs1.Text = "16"
+            Assert.Equal(1, FenetresModalesFermees(Sub() Fenetre.EnregistrersousMenuItem.PerformClick()))
+            Assert.Equal(Nom, Texte("FileNameInstallation"))
+            Assert.Equal(Contenu, IO.File.ReadAllText(Nom))
+        Finally
+            FermerFenetre()
+        End Try
+    End Sub
+
 End Class
