@@ -690,11 +690,12 @@ Partial Public Class SoloPACNoyau
 
         Try
             ' Lecture dans un fichier Capteur avec Désérialisation XML
-            Dim MyFileStream As StreamReader = New StreamReader(Filename)
-            Dim s As XmlSerializer = New XmlSerializer(Capteur.GetType)
-            Capteur = CType(s.Deserialize(MyFileStream), Capteur)
-            ' Fermeture du flux de donnée
-            MyFileStream.Close()
+            Using MyFileStream As StreamReader = New StreamReader(Filename)
+                Dim s As XmlSerializer = New XmlSerializer(Capteur.GetType)
+                Capteur = CType(s.Deserialize(MyFileStream), Capteur)
+                ' Fermeture du flux de donnée
+                MyFileStream.Close()
+            End Using
         Catch Ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier Capteur")
         End Try
@@ -740,11 +741,12 @@ Partial Public Class SoloPACNoyau
 
         Try
             ' Lecture dans un fichier PAC avec Désérialisation XML
-            Dim MyFileStream As StreamReader = New StreamReader(Filename)
-            Dim s As XmlSerializer = New XmlSerializer(PAC.GetType)
-            PAC = CType(s.Deserialize(MyFileStream), PAC)
-            ' Fermeture du flux de donnée
-            MyFileStream.Close()
+            Using MyFileStream As StreamReader = New StreamReader(Filename)
+                Dim s As XmlSerializer = New XmlSerializer(PAC.GetType)
+                PAC = CType(s.Deserialize(MyFileStream), PAC)
+                ' Fermeture du flux de donnée
+                MyFileStream.Close()
+            End Using
         Catch Ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier PAC")
         End Try
@@ -818,13 +820,14 @@ Partial Public Class SoloPACNoyau
 
         Try
             ' Lecture dans un fichier Besoins ECS avec Désérialisation XML
-            Dim MyFileStream As StreamReader = New StreamReader(Filename)
-            Dim s As XmlSerializer = New XmlSerializer(FichierBesoinsECS.GetType)
-            ' On a read failure FichierBesoinsECS keeps its previous content, and the grid is
-            ' filled from that content.
-            FichierBesoinsECS = CType(s.Deserialize(MyFileStream), FichierBesoinsECS)
-            ' Fermeture du flux de donnée
-            MyFileStream.Close()
+            Using MyFileStream As StreamReader = New StreamReader(Filename)
+                Dim s As XmlSerializer = New XmlSerializer(FichierBesoinsECS.GetType)
+                ' On a read failure FichierBesoinsECS keeps its previous content, and the grid is
+                ' filled from that content.
+                FichierBesoinsECS = CType(s.Deserialize(MyFileStream), FichierBesoinsECS)
+                ' Fermeture du flux de donnée
+                MyFileStream.Close()
+            End Using
         Catch Ex As Exception
             MessageBox.Show("Fichier " & FileNameBesoinsECS & " inexistant ou erroné", "Fichier Besoins ECS")
         End Try
