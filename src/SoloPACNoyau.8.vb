@@ -154,7 +154,7 @@ Partial Public Class SoloPACNoyau
         ' hours (within about ±0.27 h over the year).
         TSM = (229.2 * (0.000075 + 0.001868 * Math.Cos(JourAnnee_Radian) - 0.032077 * Math.Sin(JourAnnee_Radian) - 0.014615 * Math.Cos(2 * JourAnnee_Radian) - 0.04089 * Math.Sin(2 * JourAnnee_Radian))) / 60 'différence de temps entre le midi solaire et le midi local en heures.
         ' The -0.5 places the sun at the middle of the hour ending at index Heure.
-        HeureSolaire = Heure - 0.5 + TSM + ((Longitude - FuseauHoraire * 15) / 60)
+        HeureSolaire = Heure - 0.5 + TSM + ((Longitude - FuseauHoraire * 15) / 15)
 
         'Angle horaire.
         Dim AngleHoraire As Double
@@ -461,7 +461,7 @@ Partial Public Class SoloPACNoyau
             TEF_m(Mois) = (Text_m(Mois) + Text_Default) / 2 + 3.0
 
             'Creation TEF horaire.
-            For Heure = Tab_FinMois(Mois - 1) To Tab_FinMois(Mois)
+            For Heure = Tab_FinMois(Mois - 1) + 1 To Tab_FinMois(Mois)
                 TEF_Horaire(Heure) = TEF_m(Mois)
             Next
         Next
