@@ -40,10 +40,11 @@ Partial Public Class SoloPACNoyau
         ' from whatever FichierBesoinsPiscine already held. The arrays are read at indexes 1 to
         ' 12, so they need at least 13 entries.
         Try
-            Dim fs As New System.IO.StreamReader(Filename)
-            Dim xs As New XmlSerializer(FichierBesoinsPiscine.GetType)
-            FichierBesoinsPiscine = CType(xs.Deserialize(fs), FichierBesoinsPiscine)
-            fs.Close()
+            Using fs As New System.IO.StreamReader(Filename)
+                Dim xs As New XmlSerializer(FichierBesoinsPiscine.GetType)
+                FichierBesoinsPiscine = CType(xs.Deserialize(fs), FichierBesoinsPiscine)
+                fs.Close()
+            End Using
         Catch ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier Besoins Piscine")
         End Try
@@ -88,10 +89,11 @@ Partial Public Class SoloPACNoyau
         ' Same behaviour as the pool reader: on failure the grid shows the previous
         ' FichierBesoinsChauffage content.
         Try
-            Dim fs As New System.IO.StreamReader(Filename)
-            Dim xs As New XmlSerializer(FichierBesoinsChauffage.GetType)
-            FichierBesoinsChauffage = CType(xs.Deserialize(fs), FichierBesoinsChauffage)
-            fs.Close()
+            Using fs As New System.IO.StreamReader(Filename)
+                Dim xs As New XmlSerializer(FichierBesoinsChauffage.GetType)
+                FichierBesoinsChauffage = CType(xs.Deserialize(fs), FichierBesoinsChauffage)
+                fs.Close()
+            End Using
         Catch ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier Besoins Chauffage")
         End Try
