@@ -57,12 +57,9 @@ Module Rapport
         ' ____________________________________________
 
         FileNameRapportImage = System.IO.Directory.GetCurrentDirectory() & "\Rapport\ImageRapport.jpg"
-        ' Every "html" in the path becomes "jpg", not only the extension. For example,
-        ' C:\Etudes\projet.html gives C:\Etudes\projet.jpg. Replace compares case-sensitively
-        ' here, so a name ending in ".HTML" stays unchanged. In that case the image is first saved
-        ' under the report's own name and the final WriteAllText overwrites it. The image library
-        ' takes the path as given, so its separators become the system's.
-        FileDest = Replace(FileNameRapportHTML, "html", "jpg").Replace("\"c, System.IO.Path.DirectorySeparatorChar)
+        ' The report's extension becomes ".jpg": C:\Etudes\projet.html gives C:\Etudes\projet.jpg.
+        ' The image library takes the path as given, so its separators become the system's.
+        FileDest = System.IO.Path.ChangeExtension(FileNameRapportHTML, "jpg").Replace("\"c, System.IO.Path.DirectorySeparatorChar)
 
         ' The logo goes to the same Rapport folder and is linked by the bare name Logo.JPG, so the
         ' same placement rule as the scheme image applies, and the path is built with the
