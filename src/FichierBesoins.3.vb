@@ -140,6 +140,9 @@ Partial Public Class FichierBesoins
                                                                                    TextBox_CoefSaiso07.TextChanged, TextBox_CoefSaiso08.TextChanged, TextBox_CoefSaiso09.TextChanged, TextBox_CoefSaiso10.TextChanged, TextBox_CoefSaiso11.TextChanged, TextBox_CoefSaiso12.TextChanged
 
         'Sécuriser la saisie : vérifier que l'utilisateur entre des réels
+        ' A box left empty or holding a lone "-" is being typed: nothing is read until it holds more.
+        Dim SaisieEnCours As String = DirectCast(sender, TextBox).Text.Trim()
+        If SaisieEnCours = "" OrElse SaisieEnCours = "-" Then Exit Sub
         Try
             CoefSaiso(1) = Convert.ToDouble(TextBox_CoefSaiso01.Text)
         Catch ex As Exception
