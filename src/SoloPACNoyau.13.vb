@@ -134,11 +134,11 @@ Partial Public Class SoloPACNoyau
                 ' Any value other than 0 or 1 falls through to variant 2.
                 If Projet.Installation.VarianteBouclage = 0 Then
 
-                    Call BilanProductionECSInstantane_ECS3_VarianteBouclage0(FichierBesoinsECS.TECS_m(cpt_mois), TINBoucleBallonPrec, TINBoucleBallonPrio, DebBoucleBallonPrec, DebBoucleBallonPrio, TOutBoucleECSInstPrec, TOutBallon, QPipeECSInstPrec_Horaire, QPipeECSInstPrio_Horaire, QBouclage_Horaire, QRechauffeurBoucle_Horaire, TOutBoucleStockPrio)
+                    Call BilanProductionECSInstantane_ECS3_VarianteBouclage0(FichierBesoinsECS.TECS_m(cpt_mois), DebBoucleBallonPrec, TINBoucleBallonPrec, DebBoucleBallonPrio, TINBoucleBallonPrio, TOutBoucleECSInstPrec, TOutBallon, QPipeECSInstPrec_Horaire, QPipeECSInstPrio_Horaire, QBouclage_Horaire, QRechauffeurBoucle_Horaire, TOutBoucleStockPrio)
                 ElseIf Projet.Installation.VarianteBouclage = 1 Then
-                    Call BilanProductionECSInstantane_ECS3_VarianteBouclage1(FichierBesoinsECS.TECS_m(cpt_mois), TINBoucleBallonPrec, TINBoucleBallonPrio, DebBoucleBallonPrec, DebBoucleBallonPrio, TOutBoucleECSInstPrec, TOutBallon, QPipeECSInstPrec_Horaire, QPipeECSInstPrio_Horaire, QBouclage_Horaire, QRechauffeurBoucle_Horaire, TOutBoucleStockPrio)
+                    Call BilanProductionECSInstantane_ECS3_VarianteBouclage1(FichierBesoinsECS.TECS_m(cpt_mois), DebBoucleBallonPrec, TINBoucleBallonPrec, DebBoucleBallonPrio, TINBoucleBallonPrio, TOutBoucleECSInstPrec, TOutBallon, QPipeECSInstPrec_Horaire, QPipeECSInstPrio_Horaire, QBouclage_Horaire, QRechauffeurBoucle_Horaire, TOutBoucleStockPrio)
                 Else
-                    Call BilanProductionECSInstantane_ECS3_VarianteBouclage2(FichierBesoinsECS.TECS_m(cpt_mois), TINBoucleBallonPrec, TINBoucleBallonPrio, DebBoucleBallonPrec, DebBoucleBallonPrio, TOutBoucleECSInstPrec, TOutBallon, QPipeECSInstPrec_Horaire, QPipeECSInstPrio_Horaire, QBouclage_Horaire, QRechauffeurBoucle_Horaire, TOutBoucleStockPrio)
+                    Call BilanProductionECSInstantane_ECS3_VarianteBouclage2(FichierBesoinsECS.TECS_m(cpt_mois), DebBoucleBallonPrec, TINBoucleBallonPrec, DebBoucleBallonPrio, TINBoucleBallonPrio, TOutBoucleECSInstPrec, TOutBallon, QPipeECSInstPrec_Horaire, QPipeECSInstPrio_Horaire, QBouclage_Horaire, QRechauffeurBoucle_Horaire, TOutBoucleStockPrio)
                 End If
 
                 'Attention à la position
@@ -150,7 +150,7 @@ Partial Public Class SoloPACNoyau
 
                 ' Arguments bind by position: the second is taken as the condenser mass flow, the
                 ' third as the boiler supply temperature and the fourth as the boiler mass flow.
-                Matrice_Ballon_Systeme30(TFlowCondenseurPAC, TFlowCondenseurPAC_Prechauffage, Tcons_Chaudiere, TFlowChaudiere, TINBoucleBallonPrio, TINBoucleBallonPrec, DebBoucleBallonPrio, DebBoucleBallonPrec, QPAC_Prechauffage_Horaire, QChaudiere_Horaire, QEchPrechauffage_Horaire, QEchPrioritaire_Horaire, QPuiseeBallon_Horaire, StockPrechauffage_Perte_Horaire, StockPrioritaire_Perte_Horaire)
+                Matrice_Ballon_Systeme30(TFlowCondenseurPAC, TFlowCondenseurPAC_Prechauffage, Tcons_Chaudiere, TFlowChaudiere, TINBoucleBallonPrec, DebBoucleBallonPrec, TINBoucleBallonPrio, DebBoucleBallonPrio, QPAC_Prechauffage_Horaire, QChaudiere_Horaire, QEchPrechauffage_Horaire, QEchPrioritaire_Horaire, QPuiseeBallon_Horaire, StockPrechauffage_Perte_Horaire, StockPrioritaire_Perte_Horaire)
 
                 ' Records the bottom layer of the preheat tank, from which the condenser flow
                 ' leaves.
