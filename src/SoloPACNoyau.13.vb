@@ -43,10 +43,9 @@ Partial Public Class SoloPACNoyau
         Dim TINBoucleBallonPrio As Single
         Dim DebBoucleBallonPrio As Single
         Dim TFlowCondenseurPAC As Single
-        Dim TFlowCondenseurPAC_Prechauffage As Single
         Dim MassFlowCondenseurPAC_Prechauffage As Single
         Dim TFlowEvaporateurPAC_Prechauffage As Single
-        Dim TFlowChaudiere As Single
+        Dim MassFlowChaudiere As Single
         Dim TOutCapteur As Single
         Dim TOutEvap As Single
         Dim TInEvap As Single
@@ -107,13 +106,12 @@ Partial Public Class SoloPACNoyau
             Regulation_PAC_Systeme30()
             Do
                 InitMatrice() 'Init matrice à zéro
-                ' This value is a flow, not a temperature: zero while ON_Prechauffage is 0,
-                ' otherwise the nominal condenser flow times the number of heat pumps.
-                TFlowCondenseurPAC_Prechauffage = ON_Prechauffage * PAC.DebitNomCondenseur * Projet.Installation.NbPAC
-                MassFlowCondenseurPAC_Prechauffage = TFlowCondenseurPAC_Prechauffage
+                ' Zero while ON_Prechauffage is 0, otherwise the nominal condenser flow times the
+                ' number of heat pumps.
+                MassFlowCondenseurPAC_Prechauffage = ON_Prechauffage * PAC.DebitNomCondenseur * Projet.Installation.NbPAC
                 TFlowEvaporateurPAC_Prechauffage = ON_Prechauffage * PAC.DebitNomEvaporateur * Projet.Installation.NbPAC
 
-                TFlowChaudiere = ON_Chaudiere * Projet.Installation.StockPrioritaire_DebitChaudiere
+                MassFlowChaudiere = ON_Chaudiere * Projet.Installation.StockPrioritaire_DebitChaudiere
                 ' Boiler supply temperature, 10 above its setpoint.
                 Dim Tcons_Chaudiere As Single = Projet.Installation.StockPrioritaire_TconsChaudiere + 10 'DT=10°C
 
@@ -150,7 +148,7 @@ Partial Public Class SoloPACNoyau
 
                 ' Arguments bind by position: the second is taken as the condenser mass flow, the
                 ' third as the boiler supply temperature and the fourth as the boiler mass flow.
-                Matrice_Ballon_Systeme30(TFlowCondenseurPAC, TFlowCondenseurPAC_Prechauffage, Tcons_Chaudiere, TFlowChaudiere, TINBoucleBallonPrec, DebBoucleBallonPrec, TINBoucleBallonPrio, DebBoucleBallonPrio, QPAC_Prechauffage_Horaire, QChaudiere_Horaire, QEchPrechauffage_Horaire, QEchPrioritaire_Horaire, QPuiseeBallon_Horaire, StockPrechauffage_Perte_Horaire, StockPrioritaire_Perte_Horaire)
+                Matrice_Ballon_Systeme30(TFlowCondenseurPAC, MassFlowCondenseurPAC_Prechauffage, Tcons_Chaudiere, MassFlowChaudiere, TINBoucleBallonPrec, DebBoucleBallonPrec, TINBoucleBallonPrio, DebBoucleBallonPrio, QPAC_Prechauffage_Horaire, QChaudiere_Horaire, QEchPrechauffage_Horaire, QEchPrioritaire_Horaire, QPuiseeBallon_Horaire, StockPrechauffage_Perte_Horaire, StockPrioritaire_Perte_Horaire)
 
                 ' Records the bottom layer of the preheat tank, from which the condenser flow
                 ' leaves.
