@@ -133,6 +133,15 @@ Partial Public Class FichierBesoins
     End Sub
 
     ''' <summary>
+    ''' A box left empty or holding a lone "-" is being typed: its handler reads nothing until it
+    ''' holds more.
+    ''' </summary>
+    Private Shared Function SaisieEnCours(sender As Object) As Boolean
+        Dim Texte As String = DirectCast(sender, TextBox).Text.Trim()
+        Return Texte = "" OrElse Texte = "-"
+    End Function
+
+    ''' <summary>
     ''' Only indices 1..12 of CoefSaiso are written here. The array must already be allocated to at
     ''' least 13 elements, or the assignment throws.
     ''' </summary>
@@ -140,9 +149,7 @@ Partial Public Class FichierBesoins
                                                                                    TextBox_CoefSaiso07.TextChanged, TextBox_CoefSaiso08.TextChanged, TextBox_CoefSaiso09.TextChanged, TextBox_CoefSaiso10.TextChanged, TextBox_CoefSaiso11.TextChanged, TextBox_CoefSaiso12.TextChanged
 
         'Sécuriser la saisie : vérifier que l'utilisateur entre des réels
-        ' A box left empty or holding a lone "-" is being typed: nothing is read until it holds more.
-        Dim SaisieEnCours As String = DirectCast(sender, TextBox).Text.Trim()
-        If SaisieEnCours = "" OrElse SaisieEnCours = "-" Then Exit Sub
+        If SaisieEnCours(sender) Then Exit Sub
         Try
             CoefSaiso(1) = Convert.ToDouble(TextBox_CoefSaiso01.Text)
         Catch ex As Exception

@@ -8,9 +8,7 @@ Partial Public Class FichierBesoins
             TextBox_BCH01.TextChanged, TextBox_BCH02.TextChanged, TextBox_BCH03.TextChanged, TextBox_BCH04.TextChanged, TextBox_BCH05.TextChanged, TextBox_BCH06.TextChanged, TextBox_BCH07.TextChanged, TextBox_BCH08.TextChanged, TextBox_BCH09.TextChanged, TextBox_BCH10.TextChanged, TextBox_BCH11.TextChanged, TextBox_BCH12.TextChanged,
          TextBox_TConsInt01.TextChanged, TextBox_TConsInt02.TextChanged, TextBox_TConsInt03.TextChanged, TextBox_TConsInt04.TextChanged, TextBox_TConsInt05.TextChanged, TextBox_TConsInt06.TextChanged, TextBox_TConsInt07.TextChanged, TextBox_TConsInt08.TextChanged, TextBox_TConsInt09.TextChanged, TextBox_TConsInt10.TextChanged, TextBox_TConsInt11.TextChanged, TextBox_TConsInt12.TextChanged,
          TextBoxChauffage_TextBase.TextChanged, TextBoxChauffage_DTemetteur.TextChanged, TextBoxChauffage_DTNom.TextChanged, TextBoxChauffage_SurfaceChauffee.TextChanged
-        ' A box left empty or holding a lone "-" is being typed: nothing is read until it holds more.
-        Dim SaisieEnCours As String = DirectCast(sender, TextBox).Text.Trim()
-        If SaisieEnCours = "" OrElse SaisieEnCours = "-" Then Exit Sub
+        If SaisieEnCours(sender) Then Exit Sub
         Try
             ' Months are stored at indices 1 to 12. Index 0 holds the yearly total computed at the
             ' end, so BCH_m needs at least 13 elements.

@@ -17,8 +17,7 @@ Partial Public Class FichierBesoins
         ' The number in a box name is the month and the array index, 1 to 12.
         ' Slot 0 of each array is never written here, so each array needs an upper bound of at
         ' least 12.
-        Dim SaisieEnCours As String = DirectCast(sender, TextBox).Text.Trim()
-        If SaisieEnCours = "" OrElse SaisieEnCours = "-" Then Exit Sub
+        If SaisieEnCours(sender) Then Exit Sub
         Try
             Me.FichierBesoinsPiscine.Piscine_TPiscine(1) = Convert.ToDouble(TextBox_TPiscine1.Text)
         Catch ex As Exception
