@@ -167,9 +167,7 @@ Partial Public Class SoloPACNoyau
             Exit Sub
         End If
         FileNameInstallation = SaveFileDialog.FileName
-        If FileNameInstallation <> "" Then
-            Sauve_Projet(FileNameInstallation)
-        End If
+        Sauve_Projet(FileNameInstallation)
         NommeRapports()
     End Sub
 

@@ -693,8 +693,6 @@ Partial Public Class SoloPACNoyau
             Using MyFileStream As StreamReader = New StreamReader(Filename)
                 Dim s As XmlSerializer = New XmlSerializer(Capteur.GetType)
                 Capteur = CType(s.Deserialize(MyFileStream), Capteur)
-                ' Fermeture du flux de donnée
-                MyFileStream.Close()
             End Using
         Catch Ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier Capteur")
@@ -744,8 +742,6 @@ Partial Public Class SoloPACNoyau
             Using MyFileStream As StreamReader = New StreamReader(Filename)
                 Dim s As XmlSerializer = New XmlSerializer(PAC.GetType)
                 PAC = CType(s.Deserialize(MyFileStream), PAC)
-                ' Fermeture du flux de donnée
-                MyFileStream.Close()
             End Using
         Catch Ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier PAC")
@@ -825,8 +821,6 @@ Partial Public Class SoloPACNoyau
                 ' On a read failure FichierBesoinsECS keeps its previous content, and the grid is
                 ' filled from that content.
                 FichierBesoinsECS = CType(s.Deserialize(MyFileStream), FichierBesoinsECS)
-                ' Fermeture du flux de donnée
-                MyFileStream.Close()
             End Using
         Catch Ex As Exception
             MessageBox.Show("Fichier " & FileNameBesoinsECS & " inexistant ou erroné", "Fichier Besoins ECS")

@@ -43,7 +43,6 @@ Partial Public Class SoloPACNoyau
             Using fs As New System.IO.StreamReader(Filename)
                 Dim xs As New XmlSerializer(FichierBesoinsPiscine.GetType)
                 FichierBesoinsPiscine = CType(xs.Deserialize(fs), FichierBesoinsPiscine)
-                fs.Close()
             End Using
         Catch ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier Besoins Piscine")
@@ -92,7 +91,6 @@ Partial Public Class SoloPACNoyau
             Using fs As New System.IO.StreamReader(Filename)
                 Dim xs As New XmlSerializer(FichierBesoinsChauffage.GetType)
                 FichierBesoinsChauffage = CType(xs.Deserialize(fs), FichierBesoinsChauffage)
-                fs.Close()
             End Using
         Catch ex As Exception
             MessageBox.Show("Fichier " & Filename & " inexistant ou erroné", "Fichier Besoins Chauffage")
