@@ -89,8 +89,8 @@ Partial Public Class SoloPACNoyau
 
             ' COP and power depend on the condensing temperature, and that temperature depends on
             ' the heat delivered. T_Cond is therefore replaced by the new outlet temperature until
-            ' two passes differ by less than 0.01 degree. Nb only counts passes; the exit test is
-            ' that difference alone.
+            ' two passes differ by less than 0.01 degree. After 20 passes FlagOff is set, so the
+            ' next passes use the 10/45 values and the outlet no longer moves, which ends the loop.
             Do
                 ' Below 45 the fixed slopes 0.02 and 0.01 make both factors exceed 1. If
                 ' GammeTemp_PAC is neither "Haute" nor "Moyenne", the slopes keep their last
@@ -134,7 +134,7 @@ Partial Public Class SoloPACNoyau
                 DT_Cond = Abs(T_Cond - TOutlet_Cond)
                 T_Cond = TOutlet_Cond
                 Nb = Nb + 1.0F
-                If Nb > 20.0F Then Nb = 20.0F
+                If Nb > 20.0F Then FlagOff = 1.0F
             Loop Until (DT_Cond < 0.01)
 
 

@@ -147,6 +147,7 @@ Partial Public Class SoloPACNoyau
             Charge_Projet(FileNameInstallation)
             Affiche_Projet()
             DemarrageProjet = False
+            ProjetASauvegarder = False
             ButtonModification.BackColor = Color.Red
         End If
     End Sub
@@ -200,9 +201,19 @@ Partial Public Class SoloPACNoyau
     End Sub
 
     ''' <summary>
-    ''' End stops the process at once, whatever the save state.
+    ''' A project modified since it was opened or saved is offered for saving first; Annuler, or a
+    ''' cancelled Save As, keeps the program open. End then stops the process at once.
     ''' </summary>
     Private Sub QuitterMenuItem_Click(sender As Object, e As EventArgs) Handles QuitterMenuItem.Click
+        If ProjetASauvegarder Then
+            Select Case MessageBox.Show("Le projet a été modifié. Voulez-vous l'enregistrer ?", "Quitter", MessageBoxButtons.YesNoCancel)
+                Case DialogResult.Yes
+                    EnregistrerMenuItem_Click(sender, e)
+                    If ProjetASauvegarder Then Exit Sub
+                Case DialogResult.Cancel
+                    Exit Sub
+            End Select
+        End If
         End
     End Sub
 
@@ -293,6 +304,7 @@ Partial Public Class SoloPACNoyau
         Finally
             file.Close()
         End Try
+        ProjetASauvegarder = False
         ButtonSauvegarde.BackColor = SystemColors.ControlLight
     End Sub
 End Class

@@ -57,9 +57,7 @@ Partial Public Class SoloPACNoyau
     End Sub
 
     ''' <summary>
-    ''' Does not set ModificationProjet or ProjetASauvegarder itself. A town set through a postcode
-    ''' edit is flagged by the postcode handler, while picking another town in the list sets no flag
-    ''' here.
+    ''' Picking another town changes the coordinates, so the project is marked modified.
     ''' </summary>
     Private Sub ComboBoxVille_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxVille.SelectedIndexChanged
         If Not DemarrageProjet Then
@@ -73,6 +71,10 @@ Partial Public Class SoloPACNoyau
                     Projet.InfoGen.Latitude = CommunesCP(ComboBoxVille.SelectedIndex).Lat
                     Projet.InfoGen.Altitude = CommunesCP(ComboBoxVille.SelectedIndex).Alt
                 End If
+                ModificationProjet = True
+                ProjetASauvegarder = True
+                ButtonModification.BackColor = Drawing.Color.Red
+                ButtonSauvegarde.BackColor = Drawing.Color.Red
             End If
         End If
     End Sub

@@ -372,7 +372,7 @@ Partial Public Class SoloPACNoyau
 
     Private Sub ButtonSauvegarde_Click(sender As Object, e As EventArgs) Handles ButtonSauvegarde.Click
         'sauvegarde du projet dans un fichier
-        Call Sauve_Projet(FileNameInstallation)
+        Call EnregistrerMenuItem_Click(sender, e)
     End Sub
 
     ''' <summary>
@@ -404,7 +404,7 @@ Partial Public Class SoloPACNoyau
         For I = 0 To Communes.Count - 1
             ' If several communes share the postal code, the last match wins. If none matches, the
             ' previous latitude and longitude stay in place and the search runs from them.
-            If CInt(TextBoxCodePostal.Text) = CInt(Communes(I).CP) Then
+            If Val(TextBoxCodePostal.Text) = Val(Communes(I).CP) Then
                 Projet.InfoGen.CodePostal = Communes(I).CP
                 Projet.InfoGen.Latitude = CStr(Communes(I).Lat)
                 Projet.InfoGen.Longitude = CStr(Communes(I).Lon)

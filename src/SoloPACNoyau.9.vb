@@ -255,6 +255,7 @@ Partial Public Class SoloPACNoyau
                 If FichierBesoinsPiscine.Piscine_Ouverte(n) = 0 Then
 
                     PhCh = 0
+                    NbBaig = 0
                     BouclePiscine_Debit(Heure) = 0
                     BouclePiscine_TDep(Heure) = 15
                     BouclePiscine_TRet(Heure) = 15

@@ -138,6 +138,11 @@ Public Class CalculPiscineTests
             Dim PipePrec = CType(Champ(Fenetre, "QPipeECSInstPrec_m"), Single())
             Dim PipePrio = CType(Champ(Fenetre, "QPipeECSInstPrio_m"), Single())
             Assert.True(PipePrec(13) > 0 AndAlso PipePrio(13) > 0)
+            ' Bilan mensuel du bassin : un mois fermé ne demande rien, même après des mois ouverts
+            Dim Mois = IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Tempo", "PiscineBilanMensuel.txt"))
+            For m = 1 To 12
+                If Fenetre.FichierBesoinsPiscine.Piscine_Ouverte(m) = 0 Then Assert.Equal("0", Mois(m).Split(vbTab(0))(8))
+            Next
         Finally
             FermerFenetre()
         End Try

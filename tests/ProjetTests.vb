@@ -58,6 +58,7 @@ Public Class ProjetTests
 
     <Fact>
     Sub CodePostal_DonneLesCommunesEtLeursCoordonnees()
+        Dim Nom As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Installations", "EssaiCommune.xml")
         DemarrerFenetre()
         Dim Fenetre = My.Forms.SoloPACNoyau
         Try
@@ -65,7 +66,11 @@ Public Class ProjetTests
             Fenetre.TextBoxCodePostal.Text = "01000"
             Assert.Equal({"Bourg-en-Bresse", "Saint-Denis-lès-Bourg"}, Fenetre.ComboBoxVille.Items.Cast(Of String))
             Assert.Equal("Bourg-en-Bresse", Fenetre.Projet.InfoGen.Ville)
+            ' Une autre commune choisie après l'enregistrement est une modification à enregistrer
+            Fenetre.SaveFileDialog.FileName = Nom
+            Assert.Equal(0, FenetresModalesFermees(Sub() Fenetre.EnregistrersousMenuItem.PerformClick(), DialogResult.OK))
             Fenetre.ComboBoxVille.SelectedIndex = 1
+            Assert.Equal(Color.Red, Fenetre.ButtonSauvegarde.BackColor)
             Assert.Equal("Saint-Denis-lès-Bourg", Fenetre.Projet.InfoGen.Ville)
             Assert.Equal({46.2021, 5.1894, 240}, {CDbl(Fenetre.Projet.InfoGen.Latitude), CDbl(Fenetre.Projet.InfoGen.Longitude), CDbl(Fenetre.Projet.InfoGen.Altitude)})
             Assert.Equal("01000", Fenetre.Projet.InfoGen.CodePostal)
@@ -73,8 +78,19 @@ Public Class ProjetTests
             Fenetre.TextBoxCodePostal.Text = "99999"
             Assert.Equal(0, Fenetre.ComboBoxVille.Items.Count)
             Assert.Equal("Saint-Denis-lès-Bourg", Fenetre.Projet.InfoGen.Ville)
+
+            ' Code postal effacé : la recherche de stations part des dernières coordonnées
+            Fenetre.TextBoxCodePostal.Text = ""
+            Fenetre.TabControlSaisie.SelectedTab = Fenetre.TabPageGeneralites
+            Fenetre.ButtonRechercheStation.PerformClick()
+            Assert.Equal(5, Fenetre.ComboBoxMeteo.Items.Count)
+
+            ' Quitter un projet modifié demande s'il faut l'enregistrer ; Annuler laisse le programme ouvert
+            Assert.Equal(1, FenetresModalesFermees(Sub() Fenetre.QuitterMenuItem.PerformClick()))
+            Assert.True(Fenetre.Visible)
         Finally
             FermerFenetre()
+            IO.File.Delete(Nom)
         End Try
     End Sub
 
@@ -110,8 +126,9 @@ Public Class ProjetTests
         DemarrerFenetre()
         Dim Fenetre = My.Forms.SoloPACNoyau
         Try
-            ' Aucun projet ouvert : Enregistrer demande un nom, Générer rapport ne fait rien
+            ' Aucun projet ouvert : Enregistrer et le bouton Sauvegarde demandent un nom, Générer rapport ne fait rien
             Assert.Equal(1, FenetresModalesFermees(Sub() Fenetre.EnregistrerMenuItem.PerformClick()))
+            Assert.Equal(1, FenetresModalesFermees(Sub() Fenetre.ButtonSauvegarde.PerformClick()))
             Fenetre.GenererRapportHTMLMenuItem.PerformClick()
             ' Enregistrer sous annulé n'écrit rien et laisse au projet ouvert son nom
             OuvrirProjet("Exemple10.xml")
